@@ -4,10 +4,10 @@ Public Class frmDialog
     Private Remem As Boolean
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        Me.DialogResult = System.Windows.Forms.DialogResult.OK
-        ' This must be set before Close, because FormClosed encrypts this value rather than the
-        ' text box.
+        ' This must be set before DialogResult, which closes the form under Mono, because FormClosed
+        ' encrypts this value rather than the text box.
         Heslo = txtHeslo.Text
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
 

@@ -48,7 +48,10 @@ Public Class frmMain
     Public AdapterDatabaze As New ceDatabazeTableAdapters.DatabazeTableAdapter
     Public AdapterZaruky As New ceZarukyTableAdapters.ZarukyTableAdapter
 
-    Private OleConnection As New OleDb.OleDbConnection
+    ''' <summary>
+    ''' Made when an .mdb file is imported: Mono's OleDbConnection constructor throws.
+    ''' </summary>
+    Private OleConnection As OleDb.OleDbConnection
     Private MdfConnection As New SqlClient.SqlConnection
 
     ''' <summary>
@@ -87,6 +90,10 @@ Public Class frmMain
     End Sub
 
     Private Sub frmMain_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Load
+        ' Mono raises Load again when ShowInTaskbar recreates the window handle; it runs once.
+        Static Loaded As Boolean
+        If Loaded Then Exit Sub
+        Loaded = True
         Dim CommandLineStr As String = ""
         Dim CmdLine() As String = Environment.GetCommandLineArgs()
         If UBound(CmdLine) > 0 Then
@@ -480,7 +487,7 @@ Public Class frmMain
             Dim NewKFTP As New KFTP()
             NewKFTP.CloseConnection()
             Try
-                Dim se As New StringEncryption("<settings-key>")
+                Dim se As New StringEncryption(Passport)
                 Dim decryptPass As String = se.Decrypt(.Password)
 
                 ' ConnType 1 selects active mode; any other value selects passive.
@@ -674,7 +681,7 @@ Public Class frmMain
                         dbPass = fr.Heslo
                         fr.Dispose()
                     Else
-                        Dim se As New StringEncryption("<settings-key>")
+                        Dim se As New StringEncryption(Passport)
                         dbPass = se.Decrypt(.Heslo)
                         MainPass = dbPass
                     End If
@@ -725,6 +732,7 @@ Public Class frmMain
     End Function
 
     Private Function checkOLEConn(ByVal MDBfrom As String) As Boolean
+        If OleConnection Is Nothing Then OleConnection = New OleDb.OleDbConnection
         OleConnection.ConnectionString = _
             "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & MDBfrom
         Try
@@ -1662,7 +1670,7 @@ Public Class frmMain
 
             Dim NewKFTP As New KFTP()
             Try
-                Dim se As New StringEncryption("<settings-key>")
+                Dim se As New StringEncryption(Passport)
                 Dim decryptPass As String = se.Decrypt(.Password)
 
                 If NewKFTP.ConnectToServer(.FTPserver, .ConnPort, If(.ConnType = 1, KFTP.ConnectionModes.Active, _

@@ -247,12 +247,12 @@ Module modMain
         IsFolder = True
     End Function
     ''' <summary>
-    ''' Last segment after "\". "C:\a\b.tar.gz" gives "b.tar.gz", or "b.tar" with Extension = False.
+    ''' Last segment after "\" or "/". "C:\a\b.tar.gz" gives "b.tar.gz", or "b.tar" with Extension = False.
     ''' A path ending in "\" gives "". An empty path gives Nothing.
     ''' </summary>
     Public Function GetName(ByVal FullNamePath As String, Optional ByVal Extension As Boolean = True) As String
         If FullNamePath = "" Then Exit Function
-        Dim casti() As String = Split(FullNamePath, "\")
+        Dim casti() As String = Split(FullNamePath.Replace("/", "\"), "\")
         Dim filename As String = casti(UBound(casti))
         If Extension Then
             GetName = filename
@@ -267,9 +267,9 @@ Module modMain
     End Function
     Public Function GetPath(ByVal FullNamePath As String) As String
         If FullNamePath = "" Then Exit Function
-        ' "C:\a\b.txt" gives "C:\a", without a trailing backslash. A path with no backslash passes
+        ' "C:\a\b.txt" gives "C:\a", without a trailing separator. A path with no "\" or "/" passes
         ' -1 to Left, which throws.
-        GetPath = Left(FullNamePath, FullNamePath.LastIndexOf("\"))
+        GetPath = Left(FullNamePath, FullNamePath.Replace("/", "\").LastIndexOf("\"))
     End Function
     ''' <summary>
     ''' Includes the dot: "b.tar.gz" gives ".gz". With no dot, LastIndexOf is -1, so Right returns
