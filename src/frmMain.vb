@@ -425,6 +425,8 @@ Public Class frmMain
 
     Private Sub frmMain_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) _
             Handles Me.FormClosed
+        ' Under Mono a tray icon still shown after a balloon tip crashes the process at its end.
+        NotifyIcon.Visible = False
         Try
             ' The attachments folder is removed only when empty; any failure is ignored.
             If System.IO.Directory.GetFiles(ATTpath).GetUpperBound(0) = -1 Then

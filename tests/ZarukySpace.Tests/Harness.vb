@@ -1,0 +1,241 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The program keeps its files beside the executable that started the process, and under
+''' dotnet test that is the test host. So each test runs the program in a process of its own:
+''' ProgramCopy copies the program and this test assembly into a new folder and starts
+''' ZarukySpace.Tests.exe there, which runs one scenario (a Shared Sub of a test class) with the
+''' program's own forms in that folder.
+''' </summary>
+Public Class ProgramCopy
+
+    Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "zaruky-tests", Guid.NewGuid().ToString("N"))
+
+    Public Sub New()
+        Directory.CreateDirectory(Folder)
+        For Each file As String In Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory)
+            IO.File.Copy(file, Path.Combine(Folder, Path.GetFileName(file)))
+        Next
+    End Sub
+
+    Public Function File(ByVal name As String) As String
+        Return Path.Combine(Folder, name)
+    End Function
+
+    ''' <summary>
+    ''' Runs scenario in this folder, with programArgument as the program's command line, and
+    ''' fails with the scenario's output when it fails. Returns the output.
+    ''' </summary>
+    Public Function Run(ByVal scenario As String, Optional ByVal programArgument As String = "", _
+            Optional ByVal environment As Dictionary(Of String, String) = Nothing) As String
+        Dim info As New ProcessStartInfo("mono", """" & File("ZarukySpace.Tests.exe") & """ " & programArgument)
+        info.WorkingDirectory = Folder
+        info.UseShellExecute = False
+        info.RedirectStandardOutput = True
+        info.RedirectStandardError = True
+        info.EnvironmentVariables("MONO_IOMAP") = "all"
+        info.EnvironmentVariables("ZARUKY_SCENARIO") = scenario
+        info.EnvironmentVariables("PATH") = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, _
+            "..", "..", "..", "..", "..", "stubs")) & ":" & info.EnvironmentVariables("PATH")
+        If environment IsNot Nothing Then
+            For Each pair In environment
+                info.EnvironmentVariables(pair.Key) = pair.Value
+            Next
+        End If
+        Using child As Process = Process.Start(info)
+            Dim errors As Task(Of String) = child.StandardError.ReadToEndAsync()
+            Dim output As Task(Of String) = child.StandardOutput.ReadToEndAsync()
+            If Not child.WaitForExit(180000) Then
+                child.Kill()
+                Throw New Xunit.Sdk.XunitException(scenario & " did not end within 3 minutes." & vbLf & output.Result & errors.Result)
+            End If
+            If child.ExitCode <> 0 Then
+                Throw New Xunit.Sdk.XunitException(scenario & " failed:" & vbLf & output.Result & errors.Result)
+            End If
+            Return output.Result
+        End Using
+    End Function
+
+End Class
+
+''' <summary>
+''' The side of the scenario: runs the program's main form on this thread and the scenario's
+''' script on another, which acts on the forms through the UI thread as a user would.
+''' </summary>
+Public Module Harness
+
+    Private Context As SynchronizationContext
+    Private Running As Boolean
+    Private ReadOnly Handled As New HashSet(Of Form)
+    Public MainForm As ZarukySpace.frmMain
+
+    ''' <summary>
+    ''' The folder of the program copy this process runs in.
+    ''' </summary>
+    Public ReadOnly Property Folder() As String
+        Get
+            Return AppDomain.CurrentDomain.BaseDirectory
+        End Get
+    End Property
+
+    <STAThread>
+    Public Function Main() As Integer
+        Dim name As String = Environment.GetEnvironmentVariable("ZARUKY_SCENARIO")
+        Dim scenario As MethodInfo = (From t In GetType(Harness).Assembly.GetTypes()
+                                      Let m = t.GetMethod(name, BindingFlags.Public Or BindingFlags.Static)
+                                      Where m IsNot Nothing Select m).First()
+        Try
+            scenario.Invoke(Nothing, Nothing)
+            Return 0
+        Catch ex As TargetInvocationException
+            Console.Error.WriteLine(ex.InnerException.ToString())
+            Return 1
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Starts the program as its application framework does, runs script against it, and
+    ''' returns once the program has ended. Whatever the script leaves open is closed at its end.
+    ''' </summary>
+    Public Sub RunProgram(ByVal script As Action)
+        Dim failure As Exception = Nothing
+        MainForm = ZarukySpace.My.MyProject.Forms.frmMain
+        Context = SynchronizationContext.Current
+        Dim worker As New Thread(Sub()
+                                     Try
+                                         script()
+                                     Catch ex As Exception
+                                         failure = ex
+                                     End Try
+                                     Try
+                                         CloseAll()
+                                     Catch
+                                     End Try
+                                 End Sub)
+        worker.IsBackground = True
+        Running = True
+        worker.Start()
+        Application.Run(MainForm)
+        Running = False
+        If Not worker.Join(60000) Then failure = If(failure, New TimeoutException("The script did not end."))
+        MainForm.Dispose()
+        If failure IsNot Nothing Then Throw New Exception("Scenario failed", failure)
+    End Sub
+
+    ''' <summary>
+    ''' Closes open dialogs, newest first, then the main window, until the program has ended.
+    ''' </summary>
+    Public Sub CloseAll()
+        Do While Running
+            Post(Sub()
+                     Dim forms As List(Of Form) = Application.OpenForms.Cast(Of Form)().ToList()
+                     If forms.Count > 0 Then forms(forms.Count - 1).Close()
+                 End Sub)
+            Thread.Sleep(500)
+        Loop
+    End Sub
+
+    ''' <summary>
+    ''' Runs f on the UI thread and returns its result, also while a modal dialog is open.
+    ''' </summary>
+    Public Function Ui(Of T)(ByVal f As Func(Of T)) As T
+        Dim result As T
+        Dim failure As Exception = Nothing
+        Using done As New ManualResetEventSlim()
+            Context.Post(Sub()
+                             Try
+                                 result = f()
+                             Catch ex As Exception
+                                 failure = ex
+                             End Try
+                             done.Set()
+                         End Sub, Nothing)
+            If Not done.Wait(30000) Then Throw New TimeoutException("The UI thread did not answer.")
+        End Using
+        If failure IsNot Nothing Then Throw New Exception("On the UI thread: " & failure.Message, failure)
+        Return result
+    End Function
+
+    Public Sub Ui(ByVal a As Action)
+        Ui(Function()
+               a()
+               Return True
+           End Function)
+    End Sub
+
+    ''' <summary>
+    ''' Runs a on the UI thread without waiting, for an action that opens a modal dialog.
+    ''' </summary>
+    Public Sub Post(ByVal a As Action)
+        Context.Post(Sub() a(), Nothing)
+    End Sub
+
+    Public Sub WaitFor(ByVal condition As Func(Of Boolean), ByVal what As String, Optional ByVal seconds As Integer = 30)
+        Dim limit As Date = Now.AddSeconds(seconds)
+        Do Until Ui(condition)
+            If Now > limit Then Throw New TimeoutException("Waited in vain for: " & what)
+            Thread.Sleep(100)
+        Loop
+    End Sub
+
+    ''' <summary>
+    ''' Waits for a new visible dialog with this title and returns it.
+    ''' </summary>
+    Public Function Dialog(ByVal title As String) As Form
+        Dim found As Form = Nothing
+        WaitFor(Function()
+                    found = Application.OpenForms.Cast(Of Form)().LastOrDefault( _
+                        Function(f) f.Text = title AndAlso f.Visible AndAlso Not Handled.Contains(f))
+                    Return found IsNot Nothing
+                End Function, "a dialog titled " & title)
+        Handled.Add(found)
+        Return found
+    End Function
+
+    Private Function FindControl(Of T As Control)(ByVal parent As Control, Optional ByVal text As String = Nothing) As T
+        For Each c As Control In parent.Controls
+            If TypeOf c Is T AndAlso (text Is Nothing OrElse c.Text = text) Then Return CType(c, T)
+            Dim inner As T = FindControl(Of T)(c, text)
+            If inner IsNot Nothing Then Return inner
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' Clicks the button captioned buttonText in the dialog.
+    ''' </summary>
+    Public Sub Press(ByVal form As Form, ByVal buttonText As String)
+        Post(Sub() FindControl(Of Button)(form, buttonText).PerformClick())
+    End Sub
+
+    ''' <summary>
+    ''' Answers a dialog with one text box, such as InputBox or the password dialog, and presses OK.
+    ''' </summary>
+    Public Sub Answer(ByVal title As String, ByVal text As String)
+        Dim form As Form = Dialog(title)
+        Ui(Sub() FindControl(Of TextBox)(form).Text = text)
+        Press(form, "OK")
+    End Sub
+
+    ''' <summary>
+    ''' The text of a message box, as Mono's MessageBoxForm keeps it.
+    ''' </summary>
+    Public Function MessageText(ByVal form As Form) As String
+        Return Ui(Function() CStr(form.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form)))
+    End Function
+
+    ''' <summary>
+    ''' Waits for a message box with this title, checks that its text contains expected, and
+    ''' presses buttonText.
+    ''' </summary>
+    Public Sub Confirm(ByVal title As String, ByVal expected As String, Optional ByVal buttonText As String = "OK")
+        Dim form As Form = Dialog(title)
+        Assert.Contains(expected, MessageText(form))
+        Press(form, buttonText)
+    End Sub
+
+End Module
