@@ -94,6 +94,9 @@ Public Class frmMain
         Static Loaded As Boolean
         If Loaded Then Exit Sub
         Loaded = True
+        ' Mono lays the docked list over the status bar and draws it on top unless the list is
+        ' docked last, in front.
+        lvwZaruky.BringToFront()
         Dim CommandLineStr As String = ""
         Dim CmdLine() As String = Environment.GetCommandLineArgs()
         If UBound(CmdLine) > 0 Then

@@ -447,6 +447,9 @@ Public Class frmUdaje
         Me.lblMenaOpt.Text = MenaDB
 
         LoadColumnNames()
+        AddHandler txtPocDatum.DataBindings("Text").Format, AddressOf FormatDatum
+        AddHandler txtPocDatum.DataBindings("Text").Parse, AddressOf ParseDatum
+        AddHandler lblKonDatum.DataBindings("Text").Format, AddressOf FormatDatum
         Dim DatabazeRows As ceDatabaze.DatabazeRow
         Dim MenuItem As ToolStripMenuItem
 
