@@ -189,7 +189,7 @@ Public Module Harness
         Dim found As Form = Nothing
         WaitFor(Function()
                     found = Application.OpenForms.Cast(Of Form)().LastOrDefault( _
-                        Function(f) f.Text = title AndAlso f.Visible AndAlso Not Handled.Contains(f))
+                        Function(f) f.Text = title AndAlso f.Visible AndAlso f IsNot MainForm AndAlso Not Handled.Contains(f))
                     Return found IsNot Nothing
                 End Function, "a dialog titled " & title)
         Handled.Add(found)
@@ -236,6 +236,66 @@ Public Module Harness
         Dim form As Form = Dialog(title)
         Assert.Contains(expected, MessageText(form))
         Press(form, buttonText)
+    End Sub
+
+    ''' <summary>
+    ''' The first start of a new user: the database password asked for by InputBox (and then by
+    ''' the password dialog when one is given), the licence chosen and agreed to, the main list.
+    ''' </summary>
+    Public Sub FirstStart(Optional ByVal password As String = "", Optional ByVal freeware As Boolean = False)
+        Answer("Heslo databáze", password)
+        If password <> "" Then Answer("Heslo databáze záruk", password)
+        Dim licence As ZarukySpace.frmLicense = CType(Dialog("License"), ZarukySpace.frmLicense)
+        Ui(Sub()
+               If freeware Then licence.rbnFree.Checked = True
+               licence.chkAgree.Checked = True
+           End Sub)
+        WaitList()
+    End Sub
+
+    Public Sub WaitList()
+        WaitFor(Function() MainForm.Text.Contains("-db"), "the main list")
+    End Sub
+
+    ''' <summary>
+    ''' Adds an item through the program's own table adapter and reloads the main list.
+    ''' </summary>
+    Public Function AddItem(ByVal vec As String, ByVal serNum As String, ByVal datKon As Date, _
+            Optional ByVal cena As Decimal = 0, Optional ByVal cenaOpt As Decimal = 0, _
+            Optional ByVal databaze As String = "hlavní") As Integer
+        Return Ui(Function()
+                      Dim data As New ZarukySpace.ceZaruky
+                      MainForm.AdapterZaruky.Fill(data.Zaruky)
+                      Dim row As ZarukySpace.ceZaruky.ZarukyRow = data.Zaruky.AddZarukyRow(vec, serNum, Today.AddYears(-1), datKon, _
+                          cena, "", "", "", "", "", Now, False, databaze, Date.MinValue, False, "", "", cenaOpt)
+                      row.SetDatOptNull()
+                      MainForm.AdapterZaruky.Update(data.Zaruky)
+                      MainForm.proLoadDatabazeData()
+                      MainForm.proLoadDatabaze()
+                      Return row.ID
+                  End Function)
+    End Function
+
+    ''' <summary>
+    ''' The texts of the listed items' columns, column index by index.
+    ''' </summary>
+    Public Function Listed(ByVal column As Integer) As String()
+        Return Ui(Function() MainForm.lvwZaruky.Items.Cast(Of ListViewItem)().Select(Function(i) i.SubItems(column).Text).ToArray())
+    End Function
+
+    ''' <summary>
+    ''' Clicks a button of the main window's tool bar, which dispatches by ItemClicked.
+    ''' </summary>
+    Public Sub Click(ByVal item As ToolStripItem)
+        Raise(item.Owner, "OnItemClicked", New ToolStripItemClickedEventArgs(item))
+    End Sub
+
+    ''' <summary>
+    ''' Calls a protected or private method, such as a control's On... event raiser.
+    ''' </summary>
+    Public Sub Raise(ByVal target As Object, ByVal method As String, ByVal ParamArray args() As Object)
+        target.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public, Nothing, _
+            args.Select(Function(a) a.GetType()).ToArray(), Nothing).Invoke(target, args)
     End Sub
 
 End Module
