@@ -60,6 +60,21 @@ Public Class ProgramCopy
         End Using
     End Function
 
+    ''' <summary>
+    ''' Runs SQL statements on this copy's database, opened with the password the program gives.
+    ''' </summary>
+    Public Sub Sql(ByVal password As String, ByVal ParamArray statements() As String)
+        Using conn As New System.Data.SqlServerCe.SqlCeConnection("DataSource=""" & File("zaruky.sdf") & _
+                """; Password=""<database-password-prefix>" & password & """")
+            conn.Open()
+            For Each statement As String In statements
+                Using cmd As New System.Data.SqlServerCe.SqlCeCommand(statement, conn)
+                    cmd.ExecuteNonQuery()
+                End Using
+            Next
+        End Using
+    End Sub
+
 End Class
 
 ''' <summary>
