@@ -49,9 +49,12 @@ Public Class ProgramCopy
         Using child As Process = Process.Start(info)
             Dim errors As Task(Of String) = child.StandardError.ReadToEndAsync()
             Dim output As Task(Of String) = child.StandardOutput.ReadToEndAsync()
-            If Not child.WaitForExit(180000) Then
+            If Not child.WaitForExit(90000) Then
+                ' Mono writes the stacks of all threads on SIGQUIT.
+                Process.Start("kill", "-QUIT " & child.Id).WaitForExit()
+                Threading.Thread.Sleep(2000)
                 child.Kill()
-                Throw New Xunit.Sdk.XunitException(scenario & " did not end within 3 minutes." & vbLf & output.Result & errors.Result)
+                Throw New Xunit.Sdk.XunitException(scenario & " did not end within 90 seconds." & vbLf & output.Result & errors.Result)
             End If
             If child.ExitCode <> 0 Then
                 Throw New Xunit.Sdk.XunitException(scenario & " failed:" & vbLf & output.Result & errors.Result)
@@ -225,6 +228,7 @@ Public Module Harness
     ''' </summary>
     Public Sub Press(ByVal form As Form, ByVal buttonText As String)
         Post(Sub() FindControl(Of Button)(form, buttonText).PerformClick())
+        WaitFor(Function() Not form.Visible, "the dialog " & form.Text & " to close")
     End Sub
 
     ''' <summary>
