@@ -1120,6 +1120,7 @@ Public Class frmMain
 
                     CeZaruky1.Zaruky.AddZarukyRow(newRow)
                     ThreadVal.Number += 1
+                    ZarukyCount += 1
                 End If
             End If
         Next

@@ -196,9 +196,7 @@ Public Class EditTests
 
     Private Shared Sub AddAttachment(ByVal udaje As ZarukySpace.frmUdaje, ByVal file As String, ByVal name As String)
         Post(Sub() udaje.smiAdd.PerformClick())
-        Dim chooser As Form = Dialog("Vyberte soubor přílohy")
-        Ui(Sub() chooser.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = file)
-        Press(chooser, "Open")
+        ChooseFile("Vyberte soubor přílohy", file, "Open")
         Answer("Název přílohy", name)
         WaitFor(Function() udaje.smiRemove.DropDownItems.Cast(Of ToolStripItem)().Any(Function(i) i.Text = name & ".txt"), "the attachment " & name)
     End Sub

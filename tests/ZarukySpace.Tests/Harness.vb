@@ -241,6 +241,15 @@ Public Module Harness
     End Sub
 
     ''' <summary>
+    ''' Gives a file path to Mono's open or save file dialog and presses its button.
+    ''' </summary>
+    Public Sub ChooseFile(ByVal title As String, ByVal file As String, ByVal buttonText As String)
+        Dim chooser As Form = Dialog(title)
+        Ui(Sub() chooser.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = file)
+        Press(chooser, buttonText)
+    End Sub
+
+    ''' <summary>
     ''' The text of a message box, as Mono's MessageBoxForm keeps it.
     ''' </summary>
     Public Function MessageText(ByVal form As Form) As String
@@ -277,17 +286,20 @@ Public Module Harness
     End Sub
 
     ''' <summary>
-    ''' Adds an item through the program's own table adapter and reloads the main list.
+    ''' Adds an item through the program's own table adapter, with what fill sets, and reloads the
+    ''' main list.
     ''' </summary>
     Public Function AddItem(ByVal vec As String, ByVal serNum As String, ByVal datKon As Date, _
             Optional ByVal cena As Decimal = 0, Optional ByVal cenaOpt As Decimal = 0, _
-            Optional ByVal databaze As String = "hlavní") As Integer
+            Optional ByVal databaze As String = "hlavní", _
+            Optional ByVal fill As Action(Of ZarukySpace.ceZaruky.ZarukyRow) = Nothing) As Integer
         Return Ui(Function()
                       Dim data As New ZarukySpace.ceZaruky
                       MainForm.AdapterZaruky.Fill(data.Zaruky)
                       Dim row As ZarukySpace.ceZaruky.ZarukyRow = data.Zaruky.AddZarukyRow(vec, serNum, Today.AddYears(-1), datKon, _
                           cena, "", "", "", "", "", Now, False, databaze, Date.MinValue, False, "", "", cenaOpt)
                       row.SetDatOptNull()
+                      If fill IsNot Nothing Then fill(row)
                       MainForm.AdapterZaruky.Update(data.Zaruky)
                       MainForm.proLoadDatabazeData()
                       MainForm.proLoadDatabaze()
