@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Typed DataSet of the program's settings, one row kept in ZarukySet.xml. A new row carries the
-''' defaults that frmSynch_Load writes into an unfilled row, "U konce" over two months and the
-''' designer's window size. LocalPath stays NULL until the Synchro dialog is applied.
+''' defaults that frmSynch_Load writes into an unfilled row, "U konce" over two months and a window
+''' wide enough for every tool bar button. LocalPath stays NULL until the Synchro dialog is applied.
 ''' </summary>
 Partial Public Class dsSetting
     Inherits DataSet
@@ -22,7 +22,7 @@ Partial Public Class dsSetting
 
         Public Sub New()
             TableName = "Setting"
-            Columns.Add("FormWidth", GetType(Integer)).DefaultValue = 770
+            Columns.Add("FormWidth", GetType(Integer)).DefaultValue = 940
             Columns.Add("FormHeight", GetType(Integer)).DefaultValue = 405
             Columns.Add("DoKonce", GetType(Integer)).DefaultValue = 2
             Columns.Add("UseLocal", GetType(Boolean)).DefaultValue = False

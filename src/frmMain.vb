@@ -2688,10 +2688,11 @@ Aktivace:
                 ToolTipIcon.Info)
         Me.timKontrola.Enabled = Activate
         ' 1 is FormWindowState.Minimized and 0 is Normal. Watching means minimized, hidden from
-        ' the taskbar, with the check timer on.
-        Me.WindowState = CType(If(Activate, 1, 0), FormWindowState)
+        ' the taskbar, with the check timer on. Under Mono the taskbar change recreates the window,
+        ' which forgets a state set before, and Activate restores a minimized window.
         Me.ShowInTaskbar = Not Activate
-        Me.Activate()
+        Me.WindowState = CType(If(Activate, 1, 0), FormWindowState)
+        If Not Activate Then Me.Activate()
     End Sub
 
 #End Region

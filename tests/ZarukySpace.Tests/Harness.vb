@@ -145,15 +145,26 @@ Public Module Harness
     End Sub
 
     ''' <summary>
-    ''' Closes open dialogs, newest first, then the main window, until the program has ended.
+    ''' Closes open modal dialogs, newest first, then the main window, until the program has ended.
     ''' </summary>
     Public Sub CloseAll()
         Do While Running
             Post(Sub()
-                     Dim forms As List(Of Form) = Application.OpenForms.Cast(Of Form)().ToList()
-                     If forms.Count > 0 Then forms(forms.Count - 1).Close()
+                     Dim modal As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal)
+                     If modal IsNot Nothing Then modal.Close() Else MainForm.Close()
                  End Sub)
             Thread.Sleep(500)
+        Loop
+    End Sub
+
+    ''' <summary>
+    ''' Waits for the program to end by itself.
+    ''' </summary>
+    Public Sub WaitEnded(ByVal seconds As Integer)
+        Dim limit As Date = Now.AddSeconds(seconds)
+        Do While Running
+            If Now > limit Then Throw New TimeoutException("The program did not end.")
+            Thread.Sleep(100)
         Loop
     End Sub
 
