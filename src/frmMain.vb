@@ -1534,10 +1534,10 @@ Public Class frmMain
         Next
 
         ' Assigning ListViewItemSorter sorts the items at once, so the key column must still exist
-        ' here. It is removed right after, while the extra subitem stays on each item.
+        ' here. It is removed once the update ends, while the extra subitem stays on each item:
+        ' Mono lays the new items out only then, and a column removed before fails.
         lvwZaruky.ListViewItemSorter = New ListViewItemComparer( _
             DatokID.Index, "integer", False)
-        lvwZaruky.Columns.Remove(DatokID)
 
         If lvwZaruky.Items.Count = 0 Then
             tsbTisk.Enabled = False
@@ -1580,6 +1580,7 @@ Public Class frmMain
         chdMesic.AutoResize(ColumnHeaderAutoResizeStyle.HeaderSize)
         chdDen.AutoResize(ColumnHeaderAutoResizeStyle.HeaderSize)
         lvwZaruky.EndUpdate()
+        lvwZaruky.Columns.Remove(DatokID)
     End Sub
 
     '------
@@ -2381,6 +2382,12 @@ Public Class frmMain
 
     Private Sub PrintDocument_PrintPage(ByVal sender As Object, _
              ByVal e As System.Drawing.Printing.PrintPageEventArgs)
+        ' The page is laid out in hundredths of an inch. Mono's print graphics place text in points
+        ' whatever the unit, so there text and lines alike are scaled to points.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then
+            e.Graphics.PageUnit = GraphicsUnit.Point
+            e.Graphics.Transform = New Drawing2D.Matrix(0.72F, 0, 0, 0.72F, 0, 0)
+        End If
         Dim font As New Font("Microsoft Sans Serif", 24, _
             FontStyle.Bold Or FontStyle.Italic)
         Dim fontp As New Font("Arial", 10, FontStyle.Bold)
@@ -2400,17 +2407,17 @@ Public Class frmMain
                 Me.Line = 0 Then
             Dim nestedI As ListViewItem
             For Each nestedI In lvwZaruky.Items
+                If Me.Pages >= Me.PrintDocument.PrinterSettings.FromPage Then
+                    i = 0
+                    Me.Line = nestedI.Index
+                    Exit For
+                End If
+
                 i = i + 40
 
                 If i >= 920 Then
                     Pages += 1
                     i = 0
-                End If
-
-                If Me.Pages >= Me.PrintDocument.PrinterSettings.FromPage Then
-                    i = 0
-                    Me.Line = nestedI.Index
-                    Exit For
                 End If
             Next
         End If
@@ -2507,6 +2514,12 @@ Public Class frmMain
     End Sub
 
     Private Sub PrintDocument_PrintPage_Free(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
+        ' The page is laid out in hundredths of an inch. Mono's print graphics place text in points
+        ' whatever the unit, so there text and lines alike are scaled to points.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then
+            e.Graphics.PageUnit = GraphicsUnit.Point
+            e.Graphics.Transform = New Drawing2D.Matrix(0.72F, 0, 0, 0.72F, 0, 0)
+        End If
         Dim font As New Font("Microsoft Sans Serif", 24, _
             FontStyle.Bold Or FontStyle.Italic)
         Dim fontp As New Font("Arial", 11, FontStyle.Bold Or FontStyle.Underline)
@@ -2523,17 +2536,17 @@ Public Class frmMain
                 Me.Line = 0 Then
             Dim nestedI As ListViewItem
             For Each nestedI In lvwZaruky.Items
+                If Me.Pages >= Me.PrintDocument.PrinterSettings.FromPage Then
+                    i = 0
+                    Me.Line = nestedI.Index
+                    Exit For
+                End If
+
                 i = i + 40
 
                 If i >= 920 Then
                     Pages = Pages + 1
                     i = 0
-                End If
-
-                If Me.Pages >= Me.PrintDocument.PrinterSettings.FromPage Then
-                    i = 0
-                    Me.Line = nestedI.Index
-                    Exit For
                 End If
             Next
         End If

@@ -225,7 +225,7 @@ Public Module Harness
         Return found
     End Function
 
-    Private Function FindControl(Of T As Control)(ByVal parent As Control, Optional ByVal text As String = Nothing) As T
+    Public Function FindControl(Of T As Control)(ByVal parent As Control, Optional ByVal text As String = Nothing) As T
         For Each c As Control In parent.Controls
             If TypeOf c Is T AndAlso (text Is Nothing OrElse c.Text = text) Then Return CType(c, T)
             Dim inner As T = FindControl(Of T)(c, text)
@@ -240,6 +240,8 @@ Public Module Harness
     Public Sub Press(ByVal form As Form, ByVal buttonText As String)
         Post(Sub() FindControl(Of Button)(form, buttonText).PerformClick())
         WaitFor(Function() Not form.Visible, "the dialog " & form.Text & " to close")
+        ' A dialog that is shown again, such as the print dialog, counts as new then.
+        Handled.Remove(form)
     End Sub
 
     ''' <summary>
