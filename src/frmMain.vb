@@ -1895,8 +1895,9 @@ Public Class frmMain
             Return Nothing
         End If
 
+        ' Rows deleted by this merge are skipped.
         For Each rowA As ceZaruky.ZarukyRow In setData.Zaruky
-            If rowA.Databaze = strDatabaze AndAlso _
+            If rowA.RowState <> DataRowState.Deleted AndAlso rowA.Databaze = strDatabaze AndAlso _
                 rowA.Item(strColumn).ToString.ToLower = strValue.ToLower Then
                 Return rowA
             End If
