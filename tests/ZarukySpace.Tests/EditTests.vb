@@ -260,4 +260,28 @@ Public Class EditTests
                    End Sub)
     End Sub
 
+    <Fact>
+    Public Sub AttachmentsAndLinksThatCannotBeOpenedShowTheMessage()
+        Dim app As New ProgramCopy()
+        app.Run(NameOf(OpenScenario))
+    End Sub
+
+    ''' <summary>
+    ''' Mono 6.8 finds xdg-open but starts nothing for a document or a link, so the program
+    ''' shows its own messages.
+    ''' </summary>
+    Public Shared Sub OpenScenario()
+        File.WriteAllText(Path.Combine(Folder, "a.txt"), "obsah a")
+        RunProgram(Sub()
+                       FirstStart()
+                       AddItem("pracka", "P1", Today.AddDays(10), fill:=Sub(row) row.Optio1 = "http://zaruky.example.cz")
+                       Dim udaje As ZarukySpace.frmUdaje = OpenEdit()
+                       Post(Sub() Raise(udaje.txtOptio1, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)))
+                       Confirm("Spuštění odkazu", "Není nastaven výchozí webový nebo emailový klient v systému.")
+                       AddAttachment(udaje, Path.Combine(Folder, "a.txt"), "faktura")
+                       Post(Sub() udaje.cmsAttachment.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "faktura.txt").PerformClick())
+                       Dialog("Příloha")
+                   End Sub)
+    End Sub
+
 End Class
