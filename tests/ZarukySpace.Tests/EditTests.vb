@@ -94,16 +94,17 @@ Public Class EditTests
                        Confirm("Úpravy záruk", "Nezadal(a) jste název/popis položky.")
                        Ui(Sub()
                               udaje.cbxVec.Text = "Pracka"
-                              udaje.txtPocDatum.Text = "31.13.2020"
-                          End Sub)
-                       Post(Sub() udaje.ValidateChildren())
-                       Confirm("Úpravy záruk", "Vložte správný formát datumu")
-                       Ui(Sub()
-                              udaje.txtPocDatum.Text = Today.ToShortDateString()
                               udaje.txtCena.Text = "10000000"
                           End Sub)
                        Post(Sub() udaje.ValidateChildren())
                        Confirm("Úpravy záruk", "Největší povolená částka je 9 999 999,00.")
+                       Ui(Sub()
+                              udaje.txtCena.Text = "100"
+                              udaje.txtPocDatum.Text = "31.13.2020"
+                          End Sub)
+                       Post(Sub() udaje.ValidateChildren())
+                       Confirm("Úpravy záruk", "Vložte správný formát datumu")
+                       Ui(Sub() udaje.txtPocDatum.Text = Today.ToShortDateString())
                        ' A price that is no number and negative years keep the focus without a message.
                        Ui(Sub() udaje.txtCena.Text = "levne")
                        Assert.False(Validate(udaje))

@@ -116,7 +116,7 @@ Public Module Harness
     End Function
 
     ''' <summary>
-    ''' Starts the program as its application framework does, runs script against it, and
+    ''' Starts the program through its application framework, runs script against it, and
     ''' returns once the program has ended. Whatever the script leaves open is closed at its end.
     ''' </summary>
     Public Sub RunProgram(ByVal script As Action)
@@ -137,7 +137,8 @@ Public Module Harness
         worker.IsBackground = True
         Running = True
         worker.Start()
-        Application.Run(MainForm)
+        ' The application framework, as the program's own start runs it, with frmMain as its main form.
+        ZarukySpace.My.MyProject.Application.Run(Environment.GetCommandLineArgs().Skip(1).ToArray())
         Running = False
         If Not worker.Join(60000) Then failure = If(failure, New TimeoutException("The script did not end."))
         MainForm.Dispose()
@@ -145,12 +146,15 @@ Public Module Harness
     End Sub
 
     ''' <summary>
-    ''' Closes open modal dialogs, newest first, then the main window, until the program has ended.
+    ''' Closes open dialogs, modal ones first, then the main window, until the program has ended.
     ''' </summary>
     Public Sub CloseAll()
         Do While Running
             Post(Sub()
-                     Dim modal As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal)
+                     ' A modal dialog first, then any other window such as a balloon tip, then the main window.
+                     Dim forms As List(Of Form) = Application.OpenForms.Cast(Of Form)().ToList()
+                     Dim modal As Form = forms.LastOrDefault(Function(f) f.Modal)
+                     If modal Is Nothing Then modal = forms.LastOrDefault(Function(f) f IsNot MainForm)
                      If modal IsNot Nothing Then modal.Close() Else MainForm.Close()
                  End Sub)
             Thread.Sleep(500)
