@@ -128,6 +128,8 @@ Public Module Harness
                                          script()
                                      Catch ex As Exception
                                          failure = ex
+                                         ' Written at once, since a dialog left open may keep the program from ending.
+                                         Console.Error.WriteLine(ex.ToString())
                                      End Try
                                      Try
                                          CloseAll()
@@ -281,6 +283,11 @@ Public Module Harness
         Dim form As Form = Dialog(title)
         Assert.Contains(expected, MessageText(form))
         Press(form, buttonText)
+        ' Under Mono the focus coming back may validate the field again and repeat the message.
+        Thread.Sleep(300)
+        Dim again As Form = Ui(Function() Application.OpenForms.Cast(Of Form)().LastOrDefault( _
+            Function(f) f.Text = title AndAlso f.Visible AndAlso f IsNot form AndAlso f.Modal AndAlso f.GetType().Name = form.GetType().Name))
+        If again IsNot Nothing AndAlso MessageText(again).Contains(expected) Then Press(again, buttonText)
     End Sub
 
     ''' <summary>
