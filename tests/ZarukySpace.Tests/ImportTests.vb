@@ -14,8 +14,9 @@ Public Class ImportTests
         ChooseFile("Otevřete databázi záruk", file, "Open")
     End Sub
 
-    Private Shared Sub WaitImported()
-        WaitFor(Function() MainForm.tsbImport.Enabled AndAlso MainForm.Text.Contains("-db"), "the end of the import")
+    Private Shared Sub WaitImported(ByVal listed As Integer)
+        WaitFor(Function() MainForm.tsbImport.Enabled AndAlso MainForm.Text.Contains("-db") AndAlso MainForm.lvwZaruky.Items.Count = listed, _
+                "the end of the import")
     End Sub
 
     <Fact>
@@ -44,7 +45,7 @@ Public Class ImportTests
                        Import(Source())
                        ' The file has another password than the open one, so the program asks for it.
                        Answer("Heslo databáze záruk", "heslo2")
-                       WaitImported()
+                       WaitImported(2)
                        ' The item with the same serial number and the deleted one stay out.
                        Assert.Equal({"moje lednice", "pracka"}, Listed(1).OrderBy(Function(t) t))
                        Dim id As String = Listed(0)(Array.IndexOf(Listed(1), "pracka"))
@@ -70,7 +71,7 @@ Public Class ImportTests
                        FirstStart()
                        Ui(Sub() Click(MainForm.tsbVse))
                        Import(old)
-                       WaitImported()
+                       WaitImported(2)
                        Assert.Equal({"Radio", "Televize"}, Listed(1).OrderBy(Function(t) t))
                        ' Imported items are uploaded at the next close.
                        Assert.False(Ui(Function() SaveCompleted))
