@@ -2381,14 +2381,20 @@ Public Class frmMain
         PrintDocument.Print()
     End Sub
 
+    ''' <summary>
+    ''' The page is laid out in hundredths of an inch. Mono's print graphics place text in points
+    ''' whatever the unit, so there text and lines alike are scaled to points.
+    ''' </summary>
+    Private Sub proPrintUnits(ByVal g As Graphics)
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then
+            g.PageUnit = GraphicsUnit.Point
+            g.Transform = New Drawing2D.Matrix(0.72F, 0, 0, 0.72F, 0, 0)
+        End If
+    End Sub
+
     Private Sub PrintDocument_PrintPage(ByVal sender As Object, _
              ByVal e As System.Drawing.Printing.PrintPageEventArgs)
-        ' The page is laid out in hundredths of an inch. Mono's print graphics place text in points
-        ' whatever the unit, so there text and lines alike are scaled to points.
-        If Type.GetType("Mono.Runtime") IsNot Nothing Then
-            e.Graphics.PageUnit = GraphicsUnit.Point
-            e.Graphics.Transform = New Drawing2D.Matrix(0.72F, 0, 0, 0.72F, 0, 0)
-        End If
+        proPrintUnits(e.Graphics)
         Dim font As New Font("Microsoft Sans Serif", 24, _
             FontStyle.Bold Or FontStyle.Italic)
         Dim fontp As New Font("Arial", 10, FontStyle.Bold)
@@ -2515,12 +2521,7 @@ Public Class frmMain
     End Sub
 
     Private Sub PrintDocument_PrintPage_Free(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
-        ' The page is laid out in hundredths of an inch. Mono's print graphics place text in points
-        ' whatever the unit, so there text and lines alike are scaled to points.
-        If Type.GetType("Mono.Runtime") IsNot Nothing Then
-            e.Graphics.PageUnit = GraphicsUnit.Point
-            e.Graphics.Transform = New Drawing2D.Matrix(0.72F, 0, 0, 0.72F, 0, 0)
-        End If
+        proPrintUnits(e.Graphics)
         Dim font As New Font("Microsoft Sans Serif", 24, _
             FontStyle.Bold Or FontStyle.Italic)
         Dim fontp As New Font("Arial", 11, FontStyle.Bold Or FontStyle.Underline)
