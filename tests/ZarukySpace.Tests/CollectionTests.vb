@@ -51,7 +51,7 @@ Public Class CollectionTests
                        Ui(Sub() dialog.btnClose.PerformClick())
                        WaitFor(Function() MainForm.Text.EndsWith("-db  domov"), "the list of domov")
                        Assert.Equal("Spotřebič", Ui(Function() MainForm.chdVec.Text))
-                       Assert.EndsWith("50.00 EUR", Ui(Function() MainForm.sbpPrice.Text))
+                       Assert.EndsWith("50,00 EUR", Ui(Function() MainForm.sbpPrice.Text))
                        Assert.Equal({"všechny", "domov", "druha"}, Ui(Function() MainForm.ddbDBase.DropDownItems.Cast(Of ToolStripItem)().Select(Function(i) i.Text).ToArray()))
 
                        Dim data As New ZarukySpace.ceZaruky

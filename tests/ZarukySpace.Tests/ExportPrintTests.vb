@@ -10,8 +10,13 @@ Public Class ExportPrintTests
     Public Sub ExportWritesEachItemOnTwoLines()
         Dim app As New ProgramCopy()
         Dim output As String = app.Run(NameOf(ExportScenario))
-        Assert.Contains("WordPad stand-in: asked to open " & app.File("export.rtf"), output)
+        Assert.Contains("WordPad stand-in: asked to open " & app.File(ExportName), output)
     End Sub
+
+    ''' <summary>
+    ''' The file name the export offers for all collections today.
+    ''' </summary>
+    Private Shared ReadOnly ExportName As String = "Zaruky_všechny_" & Today.ToShortDateString() & ".rtf"
 
     Public Shared Sub ExportScenario()
         RunProgram(Sub()
@@ -26,11 +31,18 @@ Public Class ExportPrintTests
                                                                                        End Sub)
                        Next
                        Post(Sub() Click(MainForm.tsbExport))
-                       ChooseFile("Vyberte umístění, kam chcete exportovat data", Path.Combine(Folder, "export.rtf"), "Save")
-                       WaitFor(Function() File.Exists(Path.Combine(Folder, "export.rtf")), "the exported file")
+                       ' The offered name is kept; only the folder is put in front of it.
+                       Dim chooser As Form = Dialog("Vyberte umístění, kam chcete exportovat data")
+                       Ui(Sub()
+                              Dim box As ComboBox = chooser.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+                              Assert.Equal(ExportName, box.Text)
+                              box.Text = Path.Combine(Folder, box.Text)
+                          End Sub)
+                       Press(chooser, "Save")
+                       WaitFor(Function() File.Exists(Path.Combine(Folder, ExportName)), "the exported file")
                        Dim lines() As String = Ui(Function()
                                                       Using rtb As New RichTextBox()
-                                                          rtb.LoadFile(Path.Combine(Folder, "export.rtf"))
+                                                          rtb.LoadFile(Path.Combine(Folder, ExportName))
                                                           Return rtb.Lines
                                                       End Using
                                                   End Function)
@@ -85,6 +97,7 @@ Public Class ExportPrintTests
         Return files.Select(Function(f)
                                 Dim info As New ProcessStartInfo("pdftotext", "-layout """ & f.FullName & """ -")
                                 info.UseShellExecute = False
+                                info.StandardOutputEncoding = Text.Encoding.UTF8
                                 info.RedirectStandardOutput = True
                                 Using pdftotext As Process = Process.Start(info)
                                     Dim text As String = pdftotext.StandardOutput.ReadToEnd()
@@ -107,13 +120,13 @@ Public Class ExportPrintTests
             Assert.Contains("vec" & i.ToString("00"), pdfs(0))
             Assert.Contains("SN" & i.ToString("00"), pdfs(0))
         Next
-        Assert.Contains("300.00 Kč", pdfs(0))
+        Assert.Contains("300,00 Kč", pdfs(0))
         Assert.Equal(2, pdfs(0).Split(ChrW(12)).Count(Function(page) page.Trim() <> ""))
         Assert.Equal(1, pdfs(1).Split(ChrW(12)).Count(Function(page) page.Trim() <> ""))
         Assert.DoesNotContain("vec23", pdfs(1))
         Assert.Contains("vec24", pdfs(1))
         Assert.Contains("vec30", pdfs(1))
-        Assert.Contains("300.00 Kč", pdfs(1))
+        Assert.Contains("300,00 Kč", pdfs(1))
     End Sub
 
     Public Shared Sub PrintTrialScenario()
@@ -138,7 +151,7 @@ Public Class ExportPrintTests
         Assert.Contains("Věci se zárukou", pdf)
         Assert.Contains("pracka", pdf)
         Assert.Contains("poznamka", pdf)
-        Assert.Contains("1 500.00 Kč", pdf)
+        Assert.Contains("1 500,00 Kč", pdf)
         Assert.Contains(Today.AddYears(1).ToShortDateString(), pdf)
     End Sub
 

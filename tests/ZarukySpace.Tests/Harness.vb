@@ -37,6 +37,9 @@ Public Class ProgramCopy
         info.UseShellExecute = False
         info.RedirectStandardOutput = True
         info.RedirectStandardError = True
+        ' Under cs_CZ.UTF-8 without that system locale Mono takes ASCII as the default encoding.
+        info.StandardOutputEncoding = Text.Encoding.UTF8
+        info.StandardErrorEncoding = Text.Encoding.UTF8
         info.EnvironmentVariables("MONO_IOMAP") = "all"
         info.EnvironmentVariables("ZARUKY_SCENARIO") = scenario
         info.EnvironmentVariables("PATH") = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, _

@@ -75,7 +75,7 @@ Public Class ImportTests
                        Assert.Equal({"Radio", "Televize"}, Listed(1).OrderBy(Function(t) t))
                        ' Imported items are uploaded at the next close.
                        Assert.False(Ui(Function() SaveCompleted))
-                       Assert.Equal({"1 500.00", "300.00"}, Listed(7).OrderBy(Function(t) t.Length).Reverse())
+                       Assert.Equal({"1 500,00", "300,00"}, Listed(7).OrderBy(Function(t) t.Length).Reverse())
                    End Sub)
     End Sub
 

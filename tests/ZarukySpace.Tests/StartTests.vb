@@ -102,8 +102,8 @@ Public Class StartTests
                        WaitList()
                        Ui(Sub() Click(MainForm.tsbVse))
                        Assert.Equal({"stara lednice", "stara pracka"}, Listed(1).OrderBy(Function(t) t))
-                       Assert.Equal({"0.00", "0.00"}, Listed(16))
-                       Assert.EndsWith("1 000.00 Kč", Ui(Function() MainForm.sbpPrice.Text))
+                       Assert.Equal({"0,00", "0,00"}, Listed(16))
+                       Assert.EndsWith("1 000,00 Kč", Ui(Function() MainForm.sbpPrice.Text))
                        Dim security As New ZarukySpace.ceSecurity
                        Ui(Sub() MainForm.AdapterSecurity.Fill(security.Security))
                        Assert.Equal(3, security.Security(0).Build)

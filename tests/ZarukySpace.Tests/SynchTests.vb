@@ -151,7 +151,7 @@ Public Class SynchTests
         RunProgram(Sub()
                        WaitFor(Function() MainForm.Text.Contains("-synchroní"), "the sync at start")
                        Ui(Sub() Click(MainForm.tsbVse))
-                       Assert.Equal({"250.00"}, Listed(7))
+                       Assert.Equal({"250,00"}, Listed(7))
                        Ui(Sub() MainForm.Close())
                        WaitEnded(30)
                    End Sub)
@@ -200,7 +200,7 @@ Public Class SynchTests
                        File.Copy(Environment.GetEnvironmentVariable("ZARUKY_REMOTE"), Path.Combine(Folder, "ZarukyRem.sdf"))
                        Ui(Sub() MainForm.proSynchronize())
                        Dim items = Listed(1).Zip(Listed(7), Function(vec, cena) vec & " " & cena).OrderBy(Function(t) t)
-                       Assert.Equal({"KOLO 77.00", "lednice 50.00", "pracka 999.00", "stan 0.00"}, items)
+                       Assert.Equal({"KOLO 77,00", "lednice 50,00", "pracka 999,00", "stan 0,00"}, items)
                        Assert.NotNull(Ui(Function() ZarukySpace.CeDatabaze1.Databaze.FindByJmeno("chata")))
                    End Sub)
     End Sub
