@@ -2082,7 +2082,7 @@ Public Class frmMain
                         rtb.Text = rtb.Text & Space(18)
                     Else
                         rtb.Text = rtb.Text & ZarukyRow.SerNum _
-                            & Space(18 - Len(ZarukyRow.SerNum))
+                            & Space(Math.Max(0, 18 - Len(ZarukyRow.SerNum)))
                     End If
                     rtb.Text = rtb.Text & ZarukyRow.DatKon.ToShortDateString _
                         & Space(13 - Len(ZarukyRow.DatKon.ToShortDateString))
@@ -2090,7 +2090,7 @@ Public Class frmMain
                         rtb.Text = rtb.Text & Space(13)
                     Else
                         rtb.Text = rtb.Text & ZarukyRow.Optio2 _
-                            & Space(13 - Len(ZarukyRow.Optio2))
+                            & Space(Math.Max(0, 13 - Len(ZarukyRow.Optio2)))
                     End If
                     rtb.Text = rtb.Text & vbNewLine
                     '--
@@ -2098,13 +2098,13 @@ Public Class frmMain
                         rtb.Text = rtb.Text & Space(43)
                     Else
                         rtb.Text = rtb.Text & ZarukyRow.Dodavatel _
-                            & Space(43 - Len(ZarukyRow.Dodavatel))
+                            & Space(Math.Max(0, 43 - Len(ZarukyRow.Dodavatel)))
                     End If
                     If ZarukyRow.IsFakturaNull Then
                         rtb.Text = rtb.Text & Space(18)
                     Else
                         rtb.Text = rtb.Text & ZarukyRow.Faktura _
-                            & Space(18 - Len(ZarukyRow.Faktura))
+                            & Space(Math.Max(0, 18 - Len(ZarukyRow.Faktura)))
                     End If
                     rtb.Text = rtb.Text & ZarukyRow.DatPoc.ToShortDateString _
                         & Space(13 - Len(ZarukyRow.DatPoc.ToShortDateString))
@@ -2112,7 +2112,7 @@ Public Class frmMain
                         rtb.Text = rtb.Text & Space(13)
                     Else
                         rtb.Text = rtb.Text & ZarukyRow.Optio3 _
-                            & Space(13 - Len(ZarukyRow.Optio3))
+                            & Space(Math.Max(0, 13 - Len(ZarukyRow.Optio3)))
                     End If
                     rtb.Text = rtb.Text & vbNewLine
 

@@ -26,7 +26,8 @@ Public Class ExportPrintTests
                            AddItem(name, "SN-" & name, Today.AddDays(name.Length), fill:=Sub(row)
                                                                                            row.Dodavatel = "obchod " & name
                                                                                            row.Faktura = "F-" & name
-                                                                                           row.Optio2 = "o2 " & name
+                                                                                           ' Longer than its column of 13.
+                                                                                           row.Optio2 = "www." & name & ".com"
                                                                                            row.Optio3 = "o3 " & name
                                                                                        End Sub)
                        Next
@@ -51,7 +52,7 @@ Public Class ExportPrintTests
                        For Each name As String In {"pracka", "lednice", "televize"}
                            Dim datKon As String = Today.AddDays(name.Length).ToShortDateString()
                            Dim datPoc As String = Today.AddYears(-1).ToShortDateString()
-                           expected.Add(name.PadRight(43) & ("SN-" & name).PadRight(18) & datKon.PadRight(13) & ("o2 " & name).PadRight(13))
+                           expected.Add(name.PadRight(43) & ("SN-" & name).PadRight(18) & datKon.PadRight(13) & "www." & name & ".com")
                            expected.Add(("obchod " & name).PadRight(43) & ("F-" & name).PadRight(18) & datPoc.PadRight(13) & ("o3 " & name).PadRight(13))
                        Next
                        Assert.Equal(expected, lines.Where(Function(l) l <> ""))
