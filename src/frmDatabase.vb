@@ -79,10 +79,10 @@ Public Class frmDatabase
         btnRemove.Enabled = IIf(lbxDatabaze.Items.Count = 1, False, True)
 
         ' prasarna kvuli emulaci breakpointu ve find funkci
-        If IsNothing(dgvDatabaze.CurrentRow) Then Exit Sub
+        If IsNothing(lbxDatabaze.SelectedItem) Then Exit Sub
 
         ' prir s menou
-        btnMena.Text = "Měna: " & dgvDatabaze.CurrentRow.Cells("Mena").Value.ToString
+        btnMena.Text = "Měna: " & CType(lbxDatabaze.SelectedItem, DataRowView)("Mena").ToString
     End Sub
 
     Private Sub btnRename_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRename.Click
@@ -140,6 +140,8 @@ Public Class frmDatabase
         Data = CeDatabaze2.Databaze.NewDatabazeRow
         Data.Jmeno = NewName
         CeDatabaze2.Databaze.AddDatabazeRow(Data)
+        ' Under Mono the list loses its selection when the table changes; the current row keeps it.
+        lbxDatabaze.SelectedIndex = BindingContext(CeDatabaze2.Databaze).Position
     End Sub
 
     Private Sub btnClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClear.Click
@@ -162,6 +164,7 @@ Public Class frmDatabase
             frmMain.AdapterZaruky.DeleteByDatabaze(DeletedJmeno)
             ' Only the collection row waits for the Update on close.
             CeDatabaze2.Databaze.FindByJmeno(DeletedJmeno).Delete()
+            lbxDatabaze.SelectedIndex = BindingContext(CeDatabaze2.Databaze).Position
             FreezeForm(False)
             MessageBox.Show("Databáze ' " & DeletedJmeno & " ' je minulostí.", "Smazání databáze", MessageBoxButtons.OK, MessageBoxIcon.Information)
             ReloadData = True

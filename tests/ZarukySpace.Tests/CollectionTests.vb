@@ -41,23 +41,32 @@ Public Class CollectionTests
                        Post(Sub() dialog.btnClear.PerformClick())
                        Confirm("Vyprázdnění databáze", "Skutečně chcete odstranit všechny záznamy", "Yes")
                        Confirm("Vyprázdnění databáze", "jsou minulostí")
-                       SelectCollection(dialog, "treti")
-                       Post(Sub() dialog.btnRemove.PerformClick())
-                       Confirm("Smazání databáze", "Skutečně chcete smazat databázi ' treti ' ?", "Yes")
-                       Confirm("Smazání databáze", "je minulostí")
-                       WaitFor(Function() dialog.lbxDatabaze.Items.Count = 2, "two collections")
-
-                       SelectCollection(dialog, "domov")
-                       Ui(Sub() dialog.btnClose.PerformClick())
-                       WaitFor(Function() MainForm.Text.EndsWith("-db  domov"), "the list of domov")
-                       Assert.Equal("Spotřebič", Ui(Function() MainForm.chdVec.Text))
-                       Assert.EndsWith("50,00 EUR", Ui(Function() MainForm.sbpPrice.Text))
-                       Assert.Equal({"všechny", "domov", "druha"}, Ui(Function() MainForm.ddbDBase.DropDownItems.Cast(Of ToolStripItem)().Select(Function(i) i.Text).ToArray()))
-
+                       ' Records change in the file at once.
                        Dim data As New ZarukySpace.ceZaruky
                        Ui(Sub() MainForm.AdapterZaruky.Fill(data.Zaruky))
                        Assert.Equal(1, data.Zaruky.Count)
                        Assert.Equal({"domov", "50", "75"}, {data.Zaruky(0).Databaze, data.Zaruky(0).Cena.ToString("0"), data.Zaruky(0).CenaOpt.ToString("0")})
+                       ' Both added in this session: the last deletion leaves one collection, and
+                       ' under Mono the list loses its selection when the table changes.
+                       For Each name As String In {"treti", "druha"}
+                           SelectCollection(dialog, name)
+                           Post(Sub() dialog.btnRemove.PerformClick())
+                           Confirm("Smazání databáze", "Skutečně chcete smazat databázi ' " & name & " ' ?", "Yes")
+                           Confirm("Smazání databáze", "je minulostí")
+                       Next
+                       Post(Sub() dialog.btnAdd.PerformClick())
+                       Answer("Přidání databáze", "ctvrta")
+                       WaitFor(Function() dialog.lbxDatabaze.Items.Count = 2, "two collections")
+
+                       ' Closing switches the main window to the selected collection.
+                       Ui(Sub() dialog.btnClose.PerformClick())
+                       WaitFor(Function() MainForm.Text.EndsWith("-db  domov"), "the list of domov")
+                       Assert.Equal("Spotřebič", Ui(Function() MainForm.chdVec.Text))
+                       Assert.EndsWith("50,00 EUR", Ui(Function() MainForm.sbpPrice.Text))
+                       Assert.Equal({"všechny", "domov", "ctvrta"}, Ui(Function() MainForm.ddbDBase.DropDownItems.Cast(Of ToolStripItem)().Select(Function(i) i.Text).ToArray()))
+                       Dim collections As New ZarukySpace.ceDatabaze
+                       Ui(Sub() MainForm.AdapterDatabaze.Fill(collections.Databaze))
+                       Assert.Equal({"ctvrta Kč", "domov EUR"}, collections.Databaze.Select(Function(r) r.Jmeno & " " & r.Mena).OrderBy(Function(t) t))
 
                        Post(Sub() Click(MainForm.tsbUpravit))
                        Dim udaje As ZarukySpace.frmUdaje = CType(Harness.Dialog("Úpravy záruk"), ZarukySpace.frmUdaje)
@@ -66,7 +75,7 @@ Public Class CollectionTests
 
                        ' The switch in the drop-down shows one collection or all.
                        Ui(Sub() MainForm.ddbDBase.DropDownItems(2).PerformClick())
-                       WaitFor(Function() MainForm.Text.EndsWith("-db  druha"), "the list of druha")
+                       WaitFor(Function() MainForm.Text.EndsWith("-db  ctvrta"), "the list of ctvrta")
                        Assert.Equal(0, Ui(Function() MainForm.lvwZaruky.Items.Count))
                        Ui(Sub() MainForm.ddbDBase.DropDownItems(0).PerformClick())
                        WaitFor(Function() MainForm.Text.EndsWith("-db  všechny"), "the list of all")
