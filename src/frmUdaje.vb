@@ -558,7 +558,6 @@ Public Class frmUdaje
         If Not IsDate(Me.txtPocDatum.Text) Then
             MsgBox("Vložte správný formát datumu, např: " & Today.ToShortDateString, MsgBoxStyle.Exclamation, Me.Text)
             e.Cancel = True
-            Me.txtPocDatum.Focus()
         Else
             ' A date more than 80 calendar years from today is replaced by today.
             If Math.Abs(DateDiff(DateInterval.Year, CDate(Me.txtPocDatum.Text), Today)) > 80 Then
@@ -774,8 +773,9 @@ Public Class frmUdaje
             End If
         Next
 
-        ' The rebuilt list has no leading separator.
-        ThisRow.PrilohyMod = sAtt
+        ' The rebuilt list has no leading separator. An emptied list is a lone separator, since an
+        ' empty PrilohyMod means no pending change.
+        ThisRow.PrilohyMod = If(sAtt = "", "|", sAtt)
 
         If sAtt = "" Then
             smiRemove.Enabled = False
@@ -831,7 +831,7 @@ Public Class frmUdaje
                 Next
                 ' The pending list becomes the saved list, and an empty PrilohyMod again means no
                 ' pending change.
-                ThisRow.Prilohy = ThisRow.PrilohyMod
+                ThisRow.Prilohy = If(ThisRow.PrilohyMod = "|", "", ThisRow.PrilohyMod)
                 ThisRow.PrilohyMod = ""
             End If
         Next

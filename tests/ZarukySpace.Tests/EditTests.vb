@@ -104,6 +104,18 @@ Public Class EditTests
                           End Sub)
                        Post(Sub() udaje.ValidateChildren())
                        Confirm("Úpravy záruk", "Vložte správný formát datumu")
+                       ' Tab from an impossible date gives the same message and keeps the form open.
+                       Ui(Sub()
+                              udaje.txtPocDatum.Text = "30.2.2024"
+                              udaje.txtPocDatum.Focus()
+                          End Sub)
+                       Post(Sub() udaje.SelectNextControl(udaje.txtPocDatum, True, True, True, True))
+                       Dim message As Form = Dialog("Úpravy záruk")
+                       Assert.Contains("Vložte správný formát datumu", MessageText(message))
+                       ' Takes the focus, as it does on the user's screen.
+                       Ui(Sub() message.Activate())
+                       Press(message, "OK")
+                       Assert.True(Ui(Function() udaje.Visible))
                        Ui(Sub() udaje.txtPocDatum.Text = Today.ToShortDateString())
                        ' A price that is no number and negative years keep the focus without a message.
                        Ui(Sub() udaje.txtCena.Text = "levne")
@@ -115,6 +127,7 @@ Public Class EditTests
                        Assert.False(Validate(udaje))
                        Ui(Sub() udaje.txtRoky.Text = "1")
                        Assert.True(Validate(udaje))
+                       Ui(Sub() udaje.cmdZpet.PerformClick())
                    End Sub)
     End Sub
 
@@ -192,6 +205,7 @@ Public Class EditTests
                        Assert.Equal(80, Ui(Function() udaje.cbxVec.MaxLength))
                        Ui(Sub() udaje.ckbLength.Checked = False)
                        Assert.Equal(40, Ui(Function() udaje.cbxVec.MaxLength))
+                       Ui(Sub() udaje.cmdZpet.PerformClick())
                    End Sub)
     End Sub
 
@@ -248,16 +262,22 @@ Public Class EditTests
                        Ui(Sub() udaje.btnLast.PerformClick())
                        Ui(Sub() udaje.smiRemove.DropDownItems.Cast(Of ToolStripItem)().First(Function(i) i.Text = "navod.txt").PerformClick())
                        Assert.Equal({"foto.txt"}, Attachments(udaje))
+                       ' Removing an item's last attachment is saved too.
+                       Ui(Sub() udaje.btnFirst.PerformClick())
+                       Ui(Sub() udaje.smiRemove.DropDownItems.Cast(Of ToolStripItem)().First(Function(i) i.Text = "faktura.txt").PerformClick())
+                       Assert.Empty(Attachments(udaje))
                        Ui(Sub() udaje.cmdUlozit.PerformClick())
                        WaitFor(Function() Not File.Exists(Path.Combine(store, added & "navod.txt")), "the removed attachment's file to go")
                        Assert.True(File.Exists(Path.Combine(store, added & "foto.txt")))
+                       Assert.False(File.Exists(Path.Combine(store, old & "faktura.txt")))
+                       Assert.Equal("", Rows().First(Function(r) r.ID = old).Prilohy)
 
                        udaje = OpenEdit()
                        AddAttachment(udaje, Path.Combine(source, "d.txt"), "zaloha")
                        Assert.True(Directory.Exists(Path.Combine(store, "bak")))
                        Ui(Sub() udaje.cmdZpet.PerformClick())
                        WaitFor(Function() Not Directory.Exists(Path.Combine(store, "bak")), "the staged file to go")
-                       Assert.Equal(2, Directory.GetFiles(store).Length)
+                       Assert.Equal(1, Directory.GetFiles(store).Length)
                    End Sub)
     End Sub
 
@@ -281,7 +301,8 @@ Public Class EditTests
                        Confirm("Spuštění odkazu", "Není nastaven výchozí webový nebo emailový klient v systému.")
                        AddAttachment(udaje, Path.Combine(Folder, "a.txt"), "faktura")
                        Post(Sub() udaje.cmsAttachment.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "faktura.txt").PerformClick())
-                       Dialog("Příloha")
+                       Press(Dialog("Příloha"), "OK")
+                       Ui(Sub() udaje.cmdZpet.PerformClick())
                    End Sub)
     End Sub
 

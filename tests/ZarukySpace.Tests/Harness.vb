@@ -91,6 +91,7 @@ Public Module Harness
 
     Private Context As SynchronizationContext
     Private Running As Boolean
+    Private PostFailure As Exception
     Private ReadOnly Handled As New HashSet(Of Form)
     Public MainForm As ZarukySpace.frmMain
 
@@ -146,6 +147,7 @@ Public Module Harness
         ZarukySpace.My.MyProject.Application.Run(Environment.GetCommandLineArgs().Skip(1).ToArray())
         Running = False
         If Not worker.Join(60000) Then failure = If(failure, New TimeoutException("The script did not end."))
+        failure = If(failure, PostFailure)
         MainForm.Dispose()
         If failure IsNot Nothing Then Throw New Exception("Scenario failed", failure)
     End Sub
@@ -209,7 +211,15 @@ Public Module Harness
     ''' Runs a on the UI thread without waiting, for an action that opens a modal dialog.
     ''' </summary>
     Public Sub Post(ByVal a As Action)
-        Context.Post(Sub() a(), Nothing)
+        Context.Post(Sub()
+                         Try
+                             a()
+                         Catch ex As Exception
+                             ' Mono drops an exception of a posted action, where the program would end.
+                             PostFailure = ex
+                             Console.Error.WriteLine(ex.ToString())
+                         End Try
+                     End Sub, Nothing)
     End Sub
 
     Public Sub WaitFor(ByVal condition As Func(Of Boolean), ByVal what As String, Optional ByVal seconds As Integer = 30)
