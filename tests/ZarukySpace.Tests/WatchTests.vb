@@ -30,7 +30,12 @@ Public Class WatchTests
                        ' The daily check brings the window back for an unticked item near its end.
                        Ui(Sub() Raise(MainForm.timKontrola, "OnTick", EventArgs.Empty))
                        WaitFor(Function() MainForm.WindowState = FormWindowState.Normal AndAlso Not MainForm.timKontrola.Enabled, "the window back")
-                       ' Minimised by the user while watching, it goes back to the tray.
+                       ' Minimised by the user while watching, it goes back to the tray. The user's
+                       ' window is active then, not the balloon tip that the check shows.
+                       WaitFor(Function()
+                                   MainForm.Activate()
+                                   Return Form.ActiveForm Is MainForm
+                               End Function, "the window active")
                        Ui(Sub() MainForm.WindowState = FormWindowState.Minimized)
                        WaitFor(Function() MainForm.timKontrola.Enabled AndAlso Not MainForm.ShowInTaskbar, "the window in the tray again")
                        Ui(Sub() MainForm.miOpen.PerformClick())
