@@ -33,13 +33,7 @@ Public Class ExportPrintTests
                        Next
                        Post(Sub() Click(MainForm.tsbExport))
                        ' The offered name is kept; only the folder is put in front of it.
-                       Dim chooser As Form = Dialog("Vyberte umístění, kam chcete exportovat data")
-                       Ui(Sub()
-                              Dim box As ComboBox = chooser.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
-                              Assert.Equal(ExportName, box.Text)
-                              box.Text = Path.Combine(Folder, box.Text)
-                          End Sub)
-                       Press(chooser, "Save")
+                       Assert.Equal(ExportName, ChooseFile("Vyberte umístění, kam chcete exportovat data", Path.Combine(Folder, ExportName), "Save"))
                        WaitFor(Function() File.Exists(Path.Combine(Folder, ExportName)), "the exported file")
                        Dim lines() As String = Ui(Function()
                                                       Using rtb As New RichTextBox()

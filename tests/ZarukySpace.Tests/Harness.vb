@@ -273,13 +273,20 @@ Public Module Harness
     End Sub
 
     ''' <summary>
-    ''' Gives a file path to Mono's open or save file dialog and presses its button.
+    ''' Gives a file path to Mono's open or save file dialog and presses its button. Returns the
+    ''' file name that the dialog offered.
     ''' </summary>
-    Public Sub ChooseFile(ByVal title As String, ByVal file As String, ByVal buttonText As String)
+    Public Function ChooseFile(ByVal title As String, ByVal file As String, ByVal buttonText As String) As String
         Dim chooser As Form = Dialog(title)
-        Ui(Sub() chooser.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = file)
+        Dim offered As String = Ui(Function()
+                                       Dim box As ComboBox = chooser.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+                                       Dim text As String = box.Text
+                                       box.Text = file
+                                       Return text
+                                   End Function)
         Press(chooser, buttonText)
-    End Sub
+        Return offered
+    End Function
 
     ''' <summary>
     ''' The text of a message box, as Mono's MessageBoxForm keeps it.
