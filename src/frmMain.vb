@@ -973,8 +973,9 @@ Public Class frmMain
             End If
 
             ThreadVal.Text = ofd.FileName
-            ' Importing the open database into itself is refused. Paths are compared without case.
-            If LCase(.FileName) = LCase(SDFpath) Then
+            ' Importing the open database into itself is refused. Paths are compared without case,
+            ' "\" and "/" alike.
+            If LCase(.FileName.Replace("/", "\")) = LCase(SDFpath.Replace("/", "\")) Then
                 MessageBox.Show("Do této databáze se budou přidávat data." & vbNewLine & SDFpath, _
                     Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub

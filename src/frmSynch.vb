@@ -203,7 +203,7 @@ Public Class frmSynch
                 onoff(False)
                 ftp = New KFTP
                 Try
-                    If ftp.ConnectToServer(txtFTP.Text, 21, If(cbxType.SelectedIndex = 1, KFTP.ConnectionModes.Active, KFTP.ConnectionModes.Passive), txtUser.Text, mtbPass.Text) Then
+                    If ftp.ConnectToServer(txtFTP.Text, Convert.ToInt32(nudPort.Value), If(cbxType.SelectedIndex = 1, KFTP.ConnectionModes.Active, KFTP.ConnectionModes.Passive), txtUser.Text, mtbPass.Text) Then
                         For Each folder In parts
                             If folder <> txtFTP.Text And folder <> modMain.RemoteXmlName Then
                                 If Not ftp.SetWorkingDir(folder) Then

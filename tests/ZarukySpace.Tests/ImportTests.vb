@@ -42,6 +42,8 @@ Public Class ImportTests
                        FirstStart()
                        Ui(Sub() Click(MainForm.tsbVse))
                        AddItem("moje lednice", "L1", Today.AddDays(200))
+                       Import(Path.Combine(Folder, "zaruky.sdf"))
+                       Confirm(Ui(Function() MainForm.Text), "Do této databáze se budou přidávat data.")
                        Import(Source())
                        ' The file has another password than the open one, so the program asks for it.
                        Answer("Heslo databáze záruk", "heslo2")

@@ -2,8 +2,8 @@ Imports System.IO
 Imports System.Net.Sockets
 
 ''' <summary>
-''' A real FTP server on loopback port 21 (Debian's python3-pyftpdlib, run by /usr/bin/python3),
-''' serving a new folder with a "zaloha" subfolder to the user zaruky.
+''' A real FTP server on a loopback port, 21 unless given (Debian's python3-pyftpdlib, run by
+''' /usr/bin/python3), serving a new folder with a "zaloha" subfolder to the user zaruky.
 ''' </summary>
 Public Class FtpServer
     Implements IDisposable
@@ -11,9 +11,9 @@ Public Class FtpServer
     Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "zaruky-tests", "ftp-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly Server As Process
 
-    Public Sub New()
+    Public Sub New(Optional ByVal port As Integer = 21)
         Directory.CreateDirectory(Path.Combine(Root, "zaloha"))
-        Dim info As New ProcessStartInfo("/usr/bin/python3", "-m pyftpdlib -i 127.0.0.1 -p 21 -u zaruky -P heslo -w -d """ & Root & """")
+        Dim info As New ProcessStartInfo("/usr/bin/python3", "-m pyftpdlib -i 127.0.0.1 -p " & port & " -u zaruky -P heslo -w -d """ & Root & """")
         info.UseShellExecute = False
         info.RedirectStandardError = True
         Server = Process.Start(info)
@@ -21,7 +21,7 @@ Public Class FtpServer
         Dim limit As Date = Now.AddSeconds(20)
         Do
             Try
-                Using client As New TcpClient("127.0.0.1", 21)
+                Using client As New TcpClient("127.0.0.1", port)
                     Exit Do
                 End Using
             Catch ex As SocketException
@@ -47,7 +47,7 @@ Public Class SynchTests
     ''' <summary>
     ''' Fills the Synchro dialog for the loopback server and presses Apply.
     ''' </summary>
-    Private Shared Function ApplySynchro(ByVal password As String, ByVal remote As String) As ZarukySpace.frmSynch
+    Private Shared Function ApplySynchro(ByVal password As String, ByVal remote As String, Optional ByVal port As Integer = 21) As ZarukySpace.frmSynch
         Dim synch As ZarukySpace.frmSynch = CType(Dialog("Synchronizace XML databáze"), ZarukySpace.frmSynch)
         Ui(Sub()
                synch.ckbNetwork.Checked = True
@@ -55,6 +55,7 @@ Public Class SynchTests
                synch.txtUser.Text = "zaruky"
                synch.mtbPass.Text = password
                synch.txtNetwork.Text = remote
+               synch.nudPort.Value = port
            End Sub)
         Post(Sub() synch.btnApply.PerformClick())
         Return synch
@@ -62,12 +63,13 @@ Public Class SynchTests
 
     <Fact>
     Public Sub SynchroDialogTestsTheConnectionAndSavesIt()
-        Using server As New FtpServer()
+        Using server As New FtpServer(87)
             Dim app As New ProgramCopy()
             app.Run(NameOf(SynchroDialogScenario))
             Dim settings As String = File.ReadAllText(app.File("ZarukySet.xml"))
             Assert.Contains("<UseNetwork>true</UseNetwork>", settings)
             Assert.Contains("<ConnString>127.0.0.1/zaloha/ZarukyRem.zip</ConnString>", settings)
+            Assert.Contains("<ConnPort>87</ConnPort>", settings)
             Assert.DoesNotContain("heslo", settings)
         End Using
     End Sub
@@ -76,7 +78,7 @@ Public Class SynchTests
         RunProgram(Sub()
                        FirstStart()
                        Post(Sub() Click(MainForm.tsbSynch))
-                       Dim synch As ZarukySpace.frmSynch = ApplySynchro("spatne", "127.0.0.1/zaloha/ZarukyRem.zip")
+                       Dim synch As ZarukySpace.frmSynch = ApplySynchro("spatne", "127.0.0.1/zaloha/ZarukyRem.zip", 87)
                        Confirm("Test připojení", "Nepodařilo se připojit k FTP serveru.")
                        Ui(Sub() synch.mtbPass.Text = "heslo")
                        Ui(Sub() synch.txtNetwork.Text = "127.0.0.1/chybi/ZarukyRem.zip")
