@@ -253,7 +253,7 @@ Public Class frmMain
             ' If nothing can be started for the request, its text goes to the clipboard with
             ' instructions instead.
             Try
-                System.Diagnostics.Process.Start(RegEmailString)
+                OpenDefault(RegEmailString)
             Catch
                 Clipboard.SetText(RegEmailString)
                 MessageBox.Show("Není nastaven výchozí emailový klient v systému." & vbNewLine & vbNewLine & _

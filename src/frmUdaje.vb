@@ -739,7 +739,7 @@ Public Class frmUdaje
         FullName = ATTpath & ThisRow.ID.ToString & AttName
         TempFullName = ATTpath & "bak\" & ThisRow.ID.ToString & AttName
         Try
-            Process.Start(If(IsFile(TempFullName), TempFullName, FullName))
+            OpenDefault(If(IsFile(TempFullName), TempFullName, FullName))
         Catch exp As Exception
             MessageBox.Show(exp.Message, "Příloha", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -865,7 +865,7 @@ Public Class frmUdaje
         ' A right click opens the text with the system's default handler.
         If e.Button = Windows.Forms.MouseButtons.Right AndAlso IsHyperlink(ThisTextBox.Text) Then
             Try
-                Process.Start(ThisTextBox.Text)
+                OpenDefault(ThisTextBox.Text)
             Catch exp As Exception
                 MessageBox.Show("Není nastaven výchozí webový nebo emailový klient v systému.", "Spuštění odkazu", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End Try

@@ -7,7 +7,7 @@ Friend Class frmVyrobil
     Private Sub llbMail_LinkClicked_1(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles llbMail.LinkClicked
         llbMail.LinkVisited = True
         Try
-            Process.Start(RegEmailString)
+            OpenDefault(RegEmailString)
         Catch
             ' Fallback when no mail client opens the link: the text goes to the clipboard instead.
             Clipboard.SetText(RegEmailString)
@@ -20,7 +20,7 @@ Friend Class frmVyrobil
     Private Sub llbVb_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles llbVb.LinkClicked
         llbVb.LinkVisited = True
         Try
-            Process.Start(llbVb.Text)
+            OpenDefault(llbVb.Text)
         Catch
             MessageBox.Show("Není nastaven výchozí webový prohlížeč v systému.", "Otevření stránek", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try

@@ -432,5 +432,20 @@ Module modMain
         ' file version as major.minor.build.
         RegEmailString = "mailto:podpora@program.example?subject=Záruky Pro - registrace&body=Obsah tohoto emailu pošlete pouze, pokud již máte nebo si chcete pořídit program Záruky Pro v licenci Donationware.%0A%0AJméno Vaše nebo Společnosti: <doplňte>%0AAdresa/IČO/Ročník (nepovinné): <>%0AVýrobní číslo harddisku: " & GetHarddiskSerialNumber("C") & "%0AVygenerovala verze programu: " & versionInfo.FileMajorPart & "." & versionInfo.FileMinorPart & "." & versionInfo.FileBuildPart & "%0A%0ANa základě výše poskytnutých údajů vám bude později vygenerována registrovaná verze. Pokud chcete používat program na více počítačích, zašlete tento email z každého z nich.%0A%0AS pozdravem%0APetr Svoboda%0Ahttp:\\www.program.example"
     End Function
+    ''' <summary>
+    ''' Opens a document, a link or a mailto with the system's default program. Mono 6.8 starts
+    ''' nothing for those, so under Mono xdg-open gets what Windows' shell would open: a path
+    ''' built with "\" written with "/", and a "www." text as an http:// link.
+    ''' </summary>
+    Public Sub OpenDefault(ByVal Target As String)
+        If Type.GetType("Mono.Runtime") Is Nothing Then
+            Process.Start(Target)
+            Exit Sub
+        End If
+        If Target.ToLower.StartsWith("www.") Then Target = "http://" & Target
+        If IsFile(Target) Then Target = Target.Replace("\", "/")
+        ' Mono splits the arguments as a shell does: inside quotes "\" escapes the next "\".
+        Process.Start("xdg-open", """" & Target.Replace("\", "\\") & """")
+    End Sub
 
 End Module

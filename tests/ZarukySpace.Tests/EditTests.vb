@@ -282,26 +282,33 @@ Public Class EditTests
     End Sub
 
     <Fact>
-    Public Sub AttachmentsAndLinksThatCannotBeOpenedShowTheMessage()
+    Public Sub AttachmentsAndLinksAreHandedToXdgOpen()
         Dim app As New ProgramCopy()
-        app.Run(NameOf(OpenScenario))
+        ' The xdg-open stand-in writes each argument it gets on a line of its own.
+        Dim stand As String = app.File("bin")
+        Directory.CreateDirectory(stand)
+        File.WriteAllText(Path.Combine(stand, "xdg-open"), "#!/bin/sh" & vbLf & "printf '%s\n' ""$@"" >> """ & app.File("opened.txt") & """" & vbLf)
+        Process.Start("chmod", "+x """ & Path.Combine(stand, "xdg-open") & """").WaitForExit()
+        app.Run(NameOf(OpenScenario), environment:=New Dictionary(Of String, String) From {{"PATH", stand & ":" & Environment.GetEnvironmentVariable("PATH")}})
     End Sub
 
-    ''' <summary>
-    ''' Mono 6.8 finds xdg-open but starts nothing for a document or a link, so the program
-    ''' shows its own messages.
-    ''' </summary>
     Public Shared Sub OpenScenario()
         File.WriteAllText(Path.Combine(Folder, "a.txt"), "obsah a")
+        Dim opened As String = Path.Combine(Folder, "opened.txt")
         RunProgram(Sub()
                        FirstStart()
-                       AddItem("pracka", "P1", Today.AddDays(10), fill:=Sub(row) row.Optio1 = "http://zaruky.example.cz")
+                       Dim id As Integer = AddItem("pracka", "P1", Today.AddDays(10), fill:=Sub(row) row.Optio2 = "www.zaruky.example.cz")
                        Dim udaje As ZarukySpace.frmUdaje = OpenEdit()
-                       Post(Sub() Raise(udaje.txtOptio1, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)))
-                       Confirm("Spuštění odkazu", "Není nastaven výchozí webový nebo emailový klient v systému.")
+                       Post(Sub() Raise(udaje.txtOptio2, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)))
+                       WaitFor(Function() File.Exists(opened), "the link handed to xdg-open")
+                       Assert.Equal({"http://www.zaruky.example.cz"}, File.ReadAllLines(opened))
+                       File.Delete(opened)
                        AddAttachment(udaje, Path.Combine(Folder, "a.txt"), "faktura")
+                       Ui(Sub() udaje.cmdUlozit.PerformClick())
+                       udaje = OpenEdit()
                        Post(Sub() udaje.cmsAttachment.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "faktura.txt").PerformClick())
-                       Press(Dialog("Příloha"), "OK")
+                       WaitFor(Function() File.Exists(opened), "the attachment handed to xdg-open")
+                       Assert.Equal({Path.Combine(Folder, "prilohy zaruk", id & "faktura.txt")}, File.ReadAllLines(opened))
                        Ui(Sub() udaje.cmdZpet.PerformClick())
                    End Sub)
     End Sub
