@@ -75,6 +75,11 @@ Public Class frmMain
                 ByVal e As EventArgs) _
             Handles Me.Activated
         lvwZaruky.Tag = ""
+        ' Started minimized to the tray (-win), the check timer runs. Mono maps the window normal
+        ' all the same; once it is activated it goes back to the tray.
+        If Me.timKontrola.Enabled And Me.WindowState = FormWindowState.Normal Then
+            Me.WindowState = FormWindowState.Minimized
+        End If
     End Sub
 
     Private Sub frmMain_Deactivate(ByVal sender As Object, _

@@ -48,9 +48,13 @@ Public Class WatchTests
     Public Shared Sub StartedByAutostartScenario()
         RunProgram(Sub()
                        WaitList()
-                       ' The designer's minimised start state is lost under Mono, which maps the window
-                       ' normal; watching itself runs.
-                       Assert.True(Ui(Function() MainForm.timKontrola.Enabled AndAlso Not MainForm.ShowInTaskbar))
+                       ' Started by the autostart, the window stays in the tray with the check timer on.
+                       ' Mono reads the state from the X server once the window manager has taken the
+                       ' window.
+                       Threading.Thread.Sleep(2000)
+                       Assert.True(Ui(Function() MainForm.WindowState = FormWindowState.Minimized AndAlso MainForm.timKontrola.Enabled AndAlso Not MainForm.ShowInTaskbar))
+                       Ui(Sub() MainForm.miOpen.PerformClick())
+                       WaitFor(Function() MainForm.WindowState = FormWindowState.Normal, "the window opened from the tray")
                        ' The tray menu's watch item turns watching off.
                        Ui(Sub() MainForm.miWatch.PerformClick())
                        Assert.Null(Autostart())
