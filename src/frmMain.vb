@@ -945,7 +945,7 @@ Public Class frmMain
             proSDFCmdExecute(SdfConnection, "UPDATE Zaruky SET PrilohyMod = ''")
         End If
         If iBuild < 3 Then
-            proSDFCmdExecute(SdfConnection, "ALTER TABLE Zaruky ADD CenaOpt money NOT NULL")
+            proSDFCmdExecute(SdfConnection, "ALTER TABLE Zaruky ADD CenaOpt money DEFAULT 0 NOT NULL")
             proSDFCmdExecute(SdfConnection, "UPDATE Zaruky SET CenaOpt = 0")
             proSDFCmdExecute(SdfConnection, _
                 "ALTER TABLE Databaze ADD CenaOpt nvarchar(15) DEFAULT 'Prodejní cena' NULL")

@@ -431,18 +431,13 @@ Namespace System.Data.SqlServerCe
         ''' SQL Server Compact's dialect as SQLite takes it: an IDENTITY column becomes SQLite's
         ''' own row number, which numbers new rows one above the highest ID, as a DataSet's
         ''' auto-increment column does; GETDATE() is the local time; a bit default of 'False' or
-        ''' 'True' becomes 0 or 1; a NOT NULL column added by ALTER TABLE without a default may
-        ''' hold NULL in the rows already there, as SQLite cannot add it otherwise.
+        ''' 'True' becomes 0 or 1.
         ''' </summary>
         Friend Shared Function Translate(ByVal sql As String) As String
             sql = Regex.Replace(sql, "\bint\s+IDENTITY\b(\s*\(\s*\d+\s*,\s*\d+\s*\))?", "INTEGER", RegexOptions.IgnoreCase)
             sql = Regex.Replace(sql, "\bGETDATE\s*\(\s*\)", "datetime('now','localtime')", RegexOptions.IgnoreCase)
             sql = Regex.Replace(sql, "\bDEFAULT\s+'False'", "DEFAULT 0", RegexOptions.IgnoreCase)
             sql = Regex.Replace(sql, "\bDEFAULT\s+'True'", "DEFAULT 1", RegexOptions.IgnoreCase)
-            If Regex.IsMatch(sql, "^\s*ALTER\s+TABLE\b", RegexOptions.IgnoreCase) AndAlso _
-                    Not Regex.IsMatch(sql, "\bDEFAULT\b", RegexOptions.IgnoreCase) Then
-                sql = Regex.Replace(sql, "\s+NOT\s+NULL\b", "", RegexOptions.IgnoreCase)
-            End If
             Return sql
         End Function
 

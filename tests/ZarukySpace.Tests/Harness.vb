@@ -59,7 +59,8 @@ Public Class ProgramCopy
                 child.Kill()
                 Throw New Xunit.Sdk.XunitException(scenario & " did not end within 90 seconds." & vbLf & output.Result & errors.Result)
             End If
-            If child.ExitCode <> 0 Then
+            ' A program that ends itself with End leaves exit code 0 before the scenario is done.
+            If child.ExitCode <> 0 OrElse Not output.Result.Contains("Scenario done.") Then
                 Throw New Xunit.Sdk.XunitException(scenario & " failed:" & vbLf & output.Result & errors.Result)
             End If
             Return output.Result
@@ -112,6 +113,7 @@ Public Module Harness
                                       Where m IsNot Nothing Select m).First()
         Try
             scenario.Invoke(Nothing, Nothing)
+            Console.WriteLine("Scenario done.")
             Return 0
         Catch ex As TargetInvocationException
             Console.Error.WriteLine(ex.InnerException.ToString())
