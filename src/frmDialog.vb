@@ -41,8 +41,9 @@ Public Class frmDialog
         'pokud je treba zapamatovat heslo
 
         With dsSet.Setting.Item(0)
-            ' If the box is unchecked, the stored password row is left exactly as it was.
-            If chkHeslo.Checked Then
+            ' If the box is unchecked or the dialog is cancelled, the stored password row is left
+            ' exactly as it was.
+            If chkHeslo.Checked And Me.DialogResult = System.Windows.Forms.DialogResult.OK Then
                 'pokud je heslo prazdne
                 If txtHeslo.Text = "" Then
                     ' An empty text box clears the stored password instead of encrypting an empty

@@ -36,6 +36,8 @@ Public Class StartTests
         app.Run(NameOf(OpensWithoutAskingScenario))
         File.WriteAllText(app.File("ZarukySet.xml"), Text.RegularExpressions.Regex.Replace(settings, "<Heslo>.+</Heslo>", _
             "<Heslo>" & New ZarukySpace.StringEncryption(ZarukySpace.Passport).Encrypt("jine") & "</Heslo>"))
+        ' Cancel keeps the stored password, so the next start asks again.
+        app.Run(NameOf(CancelledScenario))
         app.Run(NameOf(AsksAgainScenario))
     End Sub
 
@@ -56,6 +58,21 @@ Public Class StartTests
 
     Public Shared Sub OpensWithoutAskingScenario()
         RunProgram(AddressOf WaitList)
+    End Sub
+
+    Public Shared Sub CancelledScenario()
+        RunProgram(Sub()
+                       Dim passwordDialog As ZarukySpace.frmDialog = CType(Dialog("Heslo databáze záruk"), ZarukySpace.frmDialog)
+                       Ui(Sub()
+                              passwordDialog.txtHeslo.Text = "nevim"
+                              passwordDialog.chkHeslo.Checked = True
+                          End Sub)
+                       Press(passwordDialog, "Storno")
+                       Dim message As Form = Dialog("Error num.5 in " & Ui(Function() MainForm.Text))
+                       Assert.Contains("Program bude ukončen.", MessageText(message))
+                       Post(Sub() FindControl(Of Button)(message, "OK").PerformClick())
+                       WaitEnded(30)
+                   End Sub)
     End Sub
 
     Public Shared Sub AsksAgainScenario()
