@@ -21,15 +21,14 @@ Implements System.Collections.IComparer.Compare
             Dim returnVal As Integer
             Select Case sType
                 Case "date"
-                    ' If either date cell is empty, the function exits with its default result 0,
-                    ' so an empty date ranks equal to any other date.
-                    If CType(x, ListViewItem).SubItems(iCol).Text = "" _
-                    Or CType(y, ListViewItem).SubItems(iCol).Text = "" Then
-                        Exit Function
+                    ' An empty date cell keeps the earliest date, so it ranks before every date.
+                    Dim dteX, dteY As Date
+                    If CType(x, ListViewItem).SubItems(iCol).Text <> "" Then
+                        dteX = CDate(CType(x, ListViewItem).SubItems(iCol).Text)
                     End If
-
-                    Dim dteX As Date = CDate(CType(x, ListViewItem).SubItems(iCol).Text)
-                    Dim dteY As Date = CDate(CType(y, ListViewItem).SubItems(iCol).Text)
+                    If CType(y, ListViewItem).SubItems(iCol).Text <> "" Then
+                        dteY = CDate(CType(y, ListViewItem).SubItems(iCol).Text)
+                    End If
                     If bAscending Then
                         returnVal = dteX.CompareTo(dteY)
                     Else

@@ -76,6 +76,13 @@ Public Class ListTests
                        Assert.Equal({"c", "b", "a"}, Listed(1))
                        Ui(Sub() Raise(MainForm.lvwZaruky, "OnColumnClick", New ColumnClickEventArgs(7)))
                        Assert.Equal({"b", "c", "a"}, Listed(1))
+                       ' Items without a sale date rank before every date, and the dates keep their order.
+                       AddItem("d", "4", Today.AddDays(40), 0D, 0D, "hlavní", Sub(row) row.DatOpt = New Date(2021, 5, 1))
+                       AddItem("e", "5", Today.AddDays(50), 0D, 0D, "hlavní", Sub(row) row.DatOpt = New Date(2020, 5, 1))
+                       Ui(Sub() Raise(MainForm.lvwZaruky, "OnColumnClick", New ColumnClickEventArgs(10)))
+                       Assert.Equal({"01.05.2021", "01.05.2020", "", "", ""}, Listed(10))
+                       Ui(Sub() Raise(MainForm.lvwZaruky, "OnColumnClick", New ColumnClickEventArgs(10)))
+                       Assert.Equal({"", "", "", "01.05.2020", "01.05.2021"}, Listed(10))
                    End Sub)
     End Sub
 
