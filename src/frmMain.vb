@@ -724,9 +724,9 @@ Public Class frmMain
     Private Function checkXMLConn(ByVal XMLfrom As String, Optional ByVal Conn12 As Integer = 1) As Boolean
         Dim dsOld As New dsZaruky
         Dim RowOld As dsZaruky.ZarukyRow
-        dsOld.ReadXml(XMLfrom)
         Try
-            ' A file whose Zaruky table has no first row is rejected.
+            ' A file that cannot be read, or whose Zaruky table has no first row, is rejected.
+            dsOld.ReadXml(XMLfrom)
             RowOld = dsOld.Zaruky(0)
 
         Catch ex As Exception
@@ -1077,10 +1077,10 @@ Public Class frmMain
                     newRow.Item("SerNum") = oldRow("SerNum")
                     newRow.Item("DatPoc") = oldRow("DatPoc")
                     newRow.Item("DatKon") = oldRow("DatKon")
-                    ' Text that is not numeric in the current culture, such as "1500.0000" under a
-                    ' comma decimal separator, is read after dropping ".0000", giving 1500.
+                    ' Text that is not numeric in the current culture, such as "1500.5000" under a
+                    ' comma decimal separator, is read with a decimal point, giving 1500.5.
                     newRow.Cena = If(IsNumeric(oldRow("Cena")), CDec(oldRow("Cena")), _
-                                    CDec(oldRow("Cena").ToString.Replace(".0000", "")))
+                                    Decimal.Parse(oldRow("Cena").ToString, Globalization.CultureInfo.InvariantCulture))
 
                     ' Optio1 stands for all three optional columns. Dodavatel implies Faktura, and
                     ' Databaze implies Oznacil, Smazano and DatOpt.
@@ -1172,6 +1172,13 @@ Public Class frmMain
     End Function
 
     Private Sub threadUpdate_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles threadUpdate.RunWorkerCompleted
+        ' A source that failed to import, or had no Vec column, is reported and counts no rows.
+        If e.Error IsNot Nothing Or ThreadVal.Number = -1 Then
+            MessageBox.Show(If(e.Error Is Nothing, "", e.Error.Message & vbNewLine & vbNewLine) & _
+                "Toto není databáze programu Záruky nebo je poškozena.", _
+                Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            ThreadVal.Number = 0
+        End If
         proLoadDatabazeData()
 
         Dim zarukyRow As ceZaruky.ZarukyRow
@@ -1181,11 +1188,11 @@ Public Class frmMain
                 Dim Priloha, filSrc, filDest As String
                 For Each Priloha In Prilohy
                     If Priloha <> "" Then
-                        ' Source files come from "prilohy zaruk" beside the file SdfConn2 opened.
+                        ' Source files come from "prilohy zaruk" beside the imported file.
                         ' Prilohy is split on "|", and each name is prefixed with an ID. E.g.
                         ' "12faktura.pdf" is copied as "57faktura.pdf" when the new row is 57.
                         ' Existing targets and missing sources are skipped.
-                        filSrc = GetPath(SdfConn2.DataSource) _
+                        filSrc = GetPath(ThreadVal.Text) _
                             & "\prilohy zaruk\" & zarukyRow.PrilohyMod & Priloha
                         filDest = ATTpath & zarukyRow.ID.ToString & Priloha
 
