@@ -214,11 +214,12 @@ Public Class frmUdaje
                 Me.smiRemove.Enabled = False
                 Me.smiRemove.DropDownItems.Clear()
 
-                ' This trims the attachment menu back to its first two items before this row's
-                ' entries are rebuilt.
+                ' This trims the attachment menu back to its first two items, and drops their icons,
+                ' before this row's entries are rebuilt.
                 Do While cmsAttachment.Items.Count <> 2
                     cmsAttachment.Items.RemoveAt(cmsAttachment.Items.Count - 1)
                 Loop
+                imgListS.Images.Clear()
 
                 Dim Prilohy As String
                 ' A non-empty PrilohyMod holds the user's unsaved attachment list and takes
@@ -284,6 +285,9 @@ Public Class frmUdaje
             SaveCompleted = False
         Catch exp As Exception
             MessageBox.Show(exp.Message, "err num: " & Err.Number.ToString, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            ' The form stays open with the unsaved edits, so they can be saved again.
+            Me.Cursor = Cursors.Default
+            Exit Sub
         End Try
         Me.Cursor = Cursors.Default
         ' Tag tells the caller whether the form closed by saving or by cancelling.
@@ -330,9 +334,9 @@ Public Class frmUdaje
                 'nelze do cen vkládat prázdný øetìzec pokud se nepøepíše ceZaruky.xsd :-(
                 If Me.txtCena.Text = "" Then
                     Me.txtCena.Text = "0"
-                    If Me.txtCenaOpt.Text = "" Then
-                        Me.txtCenaOpt.Text = "0"
-                    End If
+                End If
+                If Me.txtCenaOpt.Text = "" Then
+                    Me.txtCenaOpt.Text = "0"
                 End If
                 ' With "nenulovat" checked, the new row copies the fields now shown. Invalid dates
                 ' fall back to today.
@@ -514,8 +518,9 @@ Public Class frmUdaje
         Dim TestCena As TextBox
         TestCena = CType(eventSender, TextBox)
         If Not TestCena.Enabled Then Exit Sub
-        ' Non-numeric text keeps the focus without a message. The cap is 9 999 999.
-        If Not IsNumeric(TestCena.Text) Then
+        ' Non-numeric or empty text keeps the focus without a message (Mono's IsNumeric takes ""
+        ' for a number). The cap is 9 999 999.
+        If TestCena.Text = "" OrElse Not IsNumeric(TestCena.Text) Then
             e.Cancel = True
             Exit Sub
         End If
@@ -528,7 +533,7 @@ Public Class frmUdaje
 
     Private Sub txtMesice_Validating(ByVal eventSender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtMesice.Validating
         If Not Me.txtMesice.Enabled Then Exit Sub
-        If Not IsNumeric(Me.txtMesice.Text) Then
+        If Me.txtMesice.Text = "" OrElse Not IsNumeric(Me.txtMesice.Text) Then
             e.Cancel = True
             Exit Sub
         End If
@@ -582,7 +587,7 @@ Public Class frmUdaje
 
     Private Sub txtRoky_Validating(ByVal eventSender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtRoky.Validating
         If Not Me.txtRoky.Enabled Then Exit Sub
-        If Not IsNumeric(Me.txtRoky.Text) Then
+        If Me.txtRoky.Text = "" OrElse Not IsNumeric(Me.txtRoky.Text) Then
             e.Cancel = True
         ElseIf CInt(Me.txtRoky.Text) < 0 Then
             e.Cancel = True

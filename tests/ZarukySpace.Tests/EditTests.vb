@@ -73,6 +73,24 @@ Public Class EditTests
                           End Sub)
                        WaitFor(Function() Application.OpenForms.Count = 1, "the edit form to close")
                        Assert.Equal(3, Rows().Count)
+                       ' A save that the database refuses, here of an item deleted meanwhile, keeps the
+                       ' form open with its edits.
+                       udaje = OpenEdit()
+                       Dim shown As Integer = Ui(Function() CType(CType(udaje.BindingSource1.Current, DataRowView).Row, ZarukySpace.ceZaruky.ZarukyRow).ID)
+                       Dim data As ZarukySpace.ceZaruky.ZarukyDataTable = Rows()
+                       data.FindByID(shown).Delete()
+                       Ui(Sub()
+                              MainForm.AdapterZaruky.Update(data)
+                              udaje.cbxVec.Text = "Zmeneno"
+                          End Sub)
+                       Assert.True(Validate(udaje))
+                       Post(Sub() udaje.cmdUlozit.PerformClick())
+                       Confirm("err num: 5", "Concurrency violation")
+                       Threading.Thread.Sleep(500)
+                       Assert.Equal({"True", "Zmeneno"}, Ui(Function() {udaje.Visible.ToString(), udaje.cbxVec.Text}))
+                       Ui(Sub() udaje.cmdZpet.PerformClick())
+                       WaitFor(Function() Application.OpenForms.Count = 1, "the edit form to close")
+                       Threading.Thread.Sleep(1000)
                    End Sub)
     End Sub
 
@@ -117,8 +135,10 @@ Public Class EditTests
                        Press(message, "OK")
                        Assert.True(Ui(Function() udaje.Visible))
                        Ui(Sub() udaje.txtPocDatum.Text = Today.ToShortDateString())
-                       ' A price that is no number and negative years keep the focus without a message.
+                       ' A price that is no number or empty and negative years keep the focus without a message.
                        Ui(Sub() udaje.txtCena.Text = "levne")
+                       Assert.False(Validate(udaje))
+                       Ui(Sub() udaje.txtCena.Text = "")
                        Assert.False(Validate(udaje))
                        Ui(Sub()
                               udaje.txtCena.Text = "100"
@@ -128,6 +148,8 @@ Public Class EditTests
                        Ui(Sub() udaje.txtRoky.Text = "1")
                        Assert.True(Validate(udaje))
                        Ui(Sub() udaje.cmdZpet.PerformClick())
+                       WaitFor(Function() Application.OpenForms.Count = 1, "the edit form to close")
+                       Threading.Thread.Sleep(1000)
                    End Sub)
     End Sub
 
@@ -194,6 +216,8 @@ Public Class EditTests
                           End Sub)
                        Assert.Equal(80, Ui(Function() udaje.cbxVec.MaxLength))
                        Ui(Sub() udaje.cmdZpet.PerformClick())
+                       WaitFor(Function() Application.OpenForms.Count = 1, "the edit form to close")
+                       Threading.Thread.Sleep(1000)
                    End Sub)
     End Sub
 
@@ -206,6 +230,8 @@ Public Class EditTests
                        Ui(Sub() udaje.ckbLength.Checked = False)
                        Assert.Equal(40, Ui(Function() udaje.cbxVec.MaxLength))
                        Ui(Sub() udaje.cmdZpet.PerformClick())
+                       WaitFor(Function() Application.OpenForms.Count = 1, "the edit form to close")
+                       Threading.Thread.Sleep(1000)
                    End Sub)
     End Sub
 
@@ -310,6 +336,8 @@ Public Class EditTests
                        WaitFor(Function() File.Exists(opened), "the attachment handed to xdg-open")
                        Assert.Equal({Path.Combine(Folder, "prilohy zaruk", id & "faktura.txt")}, File.ReadAllLines(opened))
                        Ui(Sub() udaje.cmdZpet.PerformClick())
+                       WaitFor(Function() Application.OpenForms.Count = 1, "the edit form to close")
+                       Threading.Thread.Sleep(1000)
                    End Sub)
     End Sub
 
