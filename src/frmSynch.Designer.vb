@@ -188,7 +188,7 @@ Partial Class frmSynch
         'nudPort
         '
         Me.nudPort.Location = New System.Drawing.Point(113, 195)
-        Me.nudPort.Maximum = New Decimal(New Integer() {99, 0, 0, 0})
+        Me.nudPort.Maximum = New Decimal(New Integer() {65535, 0, 0, 0})
         Me.nudPort.Name = "nudPort"
         Me.nudPort.Size = New System.Drawing.Size(39, 20)
         Me.nudPort.TabIndex = 13

@@ -249,6 +249,8 @@ Public Class frmSynch
                             ' If the old temp file cannot be removed, the handler stops here,
                             ' before the settings are written.
                             If Not modMain.KillFile(tempFile, True) Then
+                                ftp.CloseConnection()
+                                onoff(True)
                                 Exit Sub
                             End If
                             If ftp.GetFile(tempFile, modMain.RemoteXmlName) Then
@@ -267,6 +269,7 @@ Public Class frmSynch
                     ftp.CloseConnection()
                     onoff(True)
                 Catch ex As Exception
+                    ftp.CloseConnection()
                     onoff(True)
                     failed = True
                     MessageBox.Show(ex.Message, "Test připojení", MessageBoxButtons.OK, MessageBoxIcon.Hand)
