@@ -47,6 +47,7 @@ Module clsNGSRegistry
         Try
             TestKey = TestKey.OpenSubKey(strKey, False)
         Catch
+            TestKey = Nothing
         End Try
 
         If TestKey Is Nothing Then
@@ -74,6 +75,7 @@ Module clsNGSRegistry
         Try
             TestKey = TestKey.CreateSubKey(strKey)
         Catch
+            TestKey = Nothing
         End Try
 
         If TestKey Is Nothing Then
@@ -108,7 +110,7 @@ Module clsNGSRegistry
         Try
             testkey = testkey.OpenSubKey(strKey, True) ' writable
         Catch
-            CreateValue = False
+            testkey = Nothing
         End Try
 
         If testkey IsNot Nothing Then
@@ -136,7 +138,10 @@ Module clsNGSRegistry
 
         'Get key and delete
         testkey = GetRegKey(lngrootkey)
-        If testkey.OpenSubKey(strKey).SubKeyCount > 0 Then
+        Dim SubKey As RegistryKey = testkey.OpenSubKey(strKey)
+        Dim HasSubKeys As Boolean = SubKey.SubKeyCount > 0
+        SubKey.Close()
+        If HasSubKeys Then
             testkey.DeleteSubKeyTree(strKey)
         Else
             testkey.DeleteSubKey(strKey)
@@ -166,7 +171,7 @@ Module clsNGSRegistry
         Try
             testkey = testkey.OpenSubKey(strKey, True) ' writable
             If Not testkey Is Nothing Then
-                testkey.DeleteValue(strValName)
+                testkey.DeleteValue(strValName, False)
                 testkey.Flush()
 
                 'close it down
@@ -216,6 +221,7 @@ Module clsNGSRegistry
                 Return arrnames
             End If
             QueryRegNames = TestKey.GetValueNames()
+            TestKey.Close()
         Catch
             QueryRegNames = arrnames
         End Try
@@ -234,6 +240,7 @@ Module clsNGSRegistry
                 Return arrnames
             End If
             QueryRegKeys = TestKey.GetSubKeyNames()
+            TestKey.Close()
         Catch
             QueryRegKeys = arrnames
         End Try
@@ -267,7 +274,7 @@ Module clsNGSRegistry
                 ' read.
                 sString = ""
                 'look at this string, didn't match last one, so look again
-                If LCase(CType(TestKey.GetValue(sName, sString), String)).Contains(LCase(strVal)) Then
+                If LCase(TestKey.GetValue(sName, sString).ToString).Contains(LCase(strVal)) Then
                     'there is a match!
                     FindRegValue = sName
                     Exit For
@@ -317,7 +324,7 @@ Module clsNGSRegistry
 
     ''' <summary>
     ''' Uses the same naming rules as RegFileType, so it must receive the same unmodified Extension
-    ''' and Title. DeleteValue is called only when the extension still points at this ProgID.
+    ''' and Title. The extension's default value is cleared only when it still points at this ProgID.
     ''' </summary>
     Public Sub UnregFileType(ByRef Extension As String, ByRef Title As String)
 
@@ -329,7 +336,7 @@ Module clsNGSRegistry
         Title = Title & ".setting"
 
         If QueryRegValue(0, Extension, "") = Title Then
-            DeleteValue(0, Extension, "") 'clear the default key
+            CreateValue(0, Extension, "", "") 'clear the default key
         End If
         DeleteRegKey(0, Title) 'delete the key
 
