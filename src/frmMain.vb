@@ -2153,7 +2153,7 @@ Public Class frmMain
             Me.Cursor = Cursors.Arrow
 
 
-            System.Diagnostics.Process.Start("WordPad.exe", .FileName)
+            System.Diagnostics.Process.Start("WordPad.exe", """" & .FileName & """")
         End With
 
     End Sub
