@@ -882,6 +882,8 @@ Public Class frmUdaje
         Dim ThisTextBox As TextBox
         ThisTextBox = CType(sender, System.Windows.Forms.TextBox)
 
+        ' A new font is made only when the text turns into a link or back, not on every keystroke.
+        If IsHyperlink(ThisTextBox.Text) = ThisTextBox.Font.Underline Then Exit Sub
         If IsHyperlink(ThisTextBox.Text) Then
             ThisTextBox.Font = New System.Drawing.Font("Arial", 9.0!, System.Drawing.FontStyle.Underline)
             ThisTextBox.ForeColor = System.Drawing.Color.FromKnownColor(System.Drawing.KnownColor.Highlight)
