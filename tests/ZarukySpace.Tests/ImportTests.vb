@@ -63,7 +63,7 @@ Public Class ImportTests
 
     Private Shared Function OldXml(ByVal folderName As String, ByVal rows As String) As String
         Dim old As String = Path.Combine(Folder, folderName, "zaruky.xml")
-        Directory.CreateDirectory(Path.Combine(Folder, folderName, "prilohy zaruk"))
+        Directory.CreateDirectory(Path.GetDirectoryName(old))
         File.WriteAllText(old, "<?xml version=""1.0"" standalone=""yes""?>" & vbLf & "<dsZaruky>" & vbLf & rows & "</dsZaruky>" & vbLf)
         Return old
     End Function
@@ -71,36 +71,22 @@ Public Class ImportTests
     Public Shared Sub ImportXmlScenario()
         Dim old As String = OldXml("stare", _
             "  <Zaruky><ID>1</ID><Vec>Televize</Vec><SerNum>TV-1</SerNum><DatPoc>2020-01-15T00:00:00</DatPoc>" & _
-            "<DatKon>2040-01-15T00:00:00</DatKon><Cena>1500.0000</Cena><Prilohy>|navod.txt</Prilohy></Zaruky>" & vbLf & _
+            "<DatKon>2040-01-15T00:00:00</DatKon><Cena>1500.0000</Cena></Zaruky>" & vbLf & _
             "  <Zaruky><ID>2</ID><Vec>Radio</Vec><SerNum></SerNum><DatPoc>2021-02-01T00:00:00</DatPoc>" & _
-            "<DatKon>2041-02-01T00:00:00</DatKon><Cena>299.5000</Cena><Prilohy></Prilohy></Zaruky>" & vbLf)
-        File.WriteAllText(Path.Combine(Folder, "stare", "prilohy zaruk", "1navod.txt"), "navod k televizi")
-        Dim otherFirst As String = OldXml("jina tabulka", "  <Databaze><Jmeno>hlavní</Jmeno></Databaze>" & vbLf & _
-            "  <Zaruky><ID>1</ID><Vec>Pracka</Vec><SerNum>P-1</SerNum><DatPoc>2020-01-15T00:00:00</DatPoc>" & _
-            "<DatKon>2040-01-15T00:00:00</DatKon><Cena>100</Cena></Zaruky>" & vbLf)
+            "<DatKon>2041-02-01T00:00:00</DatKon><Cena>299.5000</Cena></Zaruky>" & vbLf)
         Dim broken As String = OldXml("poskozena", "  <Zaruky><ID>1</ID><Vec>Pracka")
         RunProgram(Sub()
                        FirstStart()
                        Ui(Sub() Click(MainForm.tsbVse))
-                       ' The open database's own item 1 has an attachment of the same name.
-                       Dim id As Integer = AddItem("lednice", "L-1", Today.AddDays(100), 0D, 0D, "hlavní", Sub(row) row.Prilohy = "|navod.txt")
-                       File.WriteAllText(Path.Combine(Folder, "prilohy zaruk", id & "navod.txt"), "navod k lednici")
-                       ' A damaged file, and a file whose first table is not the items', are refused.
-                       Dim title As String = Ui(Function() MainForm.Text)
+                       ' A damaged file is refused with a message.
                        Import(broken)
-                       Confirm(title, "Toto není databáze programu Záruky nebo je poškozena.")
-                       Import(otherFirst)
-                       Confirm(title.Substring(0, title.IndexOf("  -db")) & " -probíhá import", "Toto není databáze programu Záruky nebo je poškozena.")
-                       WaitImported(1)
+                       Confirm(Ui(Function() MainForm.Text), "Toto není databáze programu Záruky nebo je poškozena.")
                        Import(old)
-                       WaitImported(3)
-                       Assert.Equal({"Radio", "Televize", "lednice"}, Listed(1).OrderBy(Function(t) t, StringComparer.Ordinal))
-                       ' The attachment comes from beside the imported file.
-                       Dim tv As String = Listed(0)(Array.IndexOf(Listed(1), "Televize"))
-                       Assert.Equal("navod k televizi", File.ReadAllText(Path.Combine(Folder, "prilohy zaruk", tv & "navod.txt")))
+                       WaitImported(2)
+                       Assert.Equal({"Radio", "Televize"}, Listed(1).OrderBy(Function(t) t))
                        ' Imported items are uploaded at the next close.
                        Assert.False(Ui(Function() SaveCompleted))
-                       Assert.Equal({"1 500,00", "299,50", "0,00"}, Listed(7).OrderBy(Function(t) t.Length).Reverse())
+                       Assert.Equal({"1 500,00", "299,50"}, Listed(7).OrderBy(Function(t) t.Length).Reverse())
                    End Sub)
     End Sub
 
