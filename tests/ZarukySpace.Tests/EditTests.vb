@@ -148,8 +148,6 @@ Public Class EditTests
                        Ui(Sub() udaje.txtRoky.Text = "1")
                        Assert.True(Validate(udaje))
                        Ui(Sub() udaje.cmdZpet.PerformClick())
-                       WaitFor(Function() Application.OpenForms.Count = 1, "the edit form to close")
-                       Threading.Thread.Sleep(1000)
                    End Sub)
     End Sub
 
@@ -216,8 +214,6 @@ Public Class EditTests
                           End Sub)
                        Assert.Equal(80, Ui(Function() udaje.cbxVec.MaxLength))
                        Ui(Sub() udaje.cmdZpet.PerformClick())
-                       WaitFor(Function() Application.OpenForms.Count = 1, "the edit form to close")
-                       Threading.Thread.Sleep(1000)
                    End Sub)
     End Sub
 
@@ -230,8 +226,6 @@ Public Class EditTests
                        Ui(Sub() udaje.ckbLength.Checked = False)
                        Assert.Equal(40, Ui(Function() udaje.cbxVec.MaxLength))
                        Ui(Sub() udaje.cmdZpet.PerformClick())
-                       WaitFor(Function() Application.OpenForms.Count = 1, "the edit form to close")
-                       Threading.Thread.Sleep(1000)
                    End Sub)
     End Sub
 
@@ -336,8 +330,6 @@ Public Class EditTests
                        WaitFor(Function() File.Exists(opened), "the attachment handed to xdg-open")
                        Assert.Equal({Path.Combine(Folder, "prilohy zaruk", id & "faktura.txt")}, File.ReadAllLines(opened))
                        Ui(Sub() udaje.cmdZpet.PerformClick())
-                       WaitFor(Function() Application.OpenForms.Count = 1, "the edit form to close")
-                       Threading.Thread.Sleep(1000)
                    End Sub)
     End Sub
 

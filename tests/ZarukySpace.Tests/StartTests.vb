@@ -41,15 +41,22 @@ Public Class StartTests
         app.Run(NameOf(AsksAgainScenario))
     End Sub
 
+    ''' <summary>
+    ''' Types password into the password dialog, ticks remembering it and presses buttonText.
+    ''' </summary>
+    Private Shared Sub AnswerRemembering(ByVal password As String, ByVal buttonText As String)
+        Dim passwordDialog As ZarukySpace.frmDialog = CType(Dialog("Heslo databáze záruk"), ZarukySpace.frmDialog)
+        Ui(Sub()
+               passwordDialog.txtHeslo.Text = password
+               passwordDialog.chkHeslo.Checked = True
+           End Sub)
+        Press(passwordDialog, buttonText)
+    End Sub
+
     Public Shared Sub RememberPasswordScenario()
         RunProgram(Sub()
                        Answer("Heslo databáze", "tajne")
-                       Dim passwordDialog As ZarukySpace.frmDialog = CType(Dialog("Heslo databáze záruk"), ZarukySpace.frmDialog)
-                       Ui(Sub()
-                              passwordDialog.txtHeslo.Text = "tajne"
-                              passwordDialog.chkHeslo.Checked = True
-                          End Sub)
-                       Press(passwordDialog, "OK")
+                       AnswerRemembering("tajne", "OK")
                        Dim licence As ZarukySpace.frmLicense = CType(Dialog("License"), ZarukySpace.frmLicense)
                        Ui(Sub() licence.chkAgree.Checked = True)
                        WaitList()
@@ -62,12 +69,7 @@ Public Class StartTests
 
     Public Shared Sub CancelledScenario()
         RunProgram(Sub()
-                       Dim passwordDialog As ZarukySpace.frmDialog = CType(Dialog("Heslo databáze záruk"), ZarukySpace.frmDialog)
-                       Ui(Sub()
-                              passwordDialog.txtHeslo.Text = "nevim"
-                              passwordDialog.chkHeslo.Checked = True
-                          End Sub)
-                       Press(passwordDialog, "Storno")
+                       AnswerRemembering("nevim", "Storno")
                        Dim message As Form = Dialog("Error num.5 in " & Ui(Function() MainForm.Text))
                        Assert.Contains("Program bude ukončen.", MessageText(message))
                        Post(Sub() FindControl(Of Button)(message, "OK").PerformClick())
