@@ -1396,7 +1396,7 @@ Public Class frmMain
         lvwZaruky.Items.Clear()
 
         Dim SelectedData As SelectedTag
-        Dim FromLastDays, pom1 As Integer
+        Dim FromLastDays, SortDays As Integer
 
         ' In Verze 1 the all-items filter, export, sync and the database switch are hidden. The
         ' Faktura, sale date, Dodavatel and Optio1 columns stay blank.
@@ -1501,9 +1501,9 @@ Public Class frmMain
                     FromLastDays = dZbyva.Day - 1
 
                     'nebezpečno převádět na months tam a zpět - měsíční jedy - roky
-                    pom1 = iRok * 12 * 30 + iMesic * 30 + FromLastDays
+                    SortDays = iRok * 12 * 30 + iMesic * 30 + FromLastDays
 
-                    ' pom1 is a sort key that counts 360-day years and 30-day months. For the
+                    ' SortDays is a sort key that counts 360-day years and 30-day months. For the
                     ' example above it is 360 + 30 + 3 = 393. It goes in as the last subitem,
                     ' under the temporary "dny" column.
                     Dim lvi As New ListViewItem()
@@ -1531,7 +1531,7 @@ Public Class frmMain
                         .SubItems.Add(IIf(demoo, SelectedData.Optio1, ""))
                         .SubItems.Add(SelectedData.Priloha)
                         .SubItems.Add(SelectedData.CenaOpt)
-                        .SubItems.Add(pom1.ToString)
+                        .SubItems.Add(SortDays.ToString)
                     End With
                     lvwZaruky.Items.Add(lvi)
 
@@ -2052,7 +2052,7 @@ Public Class frmMain
 #Region "btn_Export"
 
     Private Sub ExportDatabase()
-        Dim ion(), ior() As Integer
+        Dim recordStart(), recordLength() As Integer
 
         Dim sfd As New SaveFileDialog
         sfd.Filter = "RichTextFormat (*.rtf)|*.rtf"
@@ -2067,8 +2067,8 @@ Public Class frmMain
             Dim rtb As New RichTextBox
             Dim altColor As Boolean
 
-            ReDim ion(dvZaruky.Count - 1)
-            ReDim ior(dvZaruky.Count - 1)
+            ReDim recordStart(dvZaruky.Count - 1)
+            ReDim recordLength(dvZaruky.Count - 1)
             Dim DRow As DataRowView
             Dim ZarukyRow As ceZaruky.ZarukyRow
             Dim i As Integer = -1
@@ -2079,9 +2079,9 @@ Public Class frmMain
                 If Not ZarukyRow.Smazano Then
 
                     i += 1
-                    ' ion and ior hold the start and length of each record's two lines. They are
-                    ' used to color records alternately in Brown and Coral, in bold Courier.
-                    ion(i) = Len(rtb.Text) - i * 2
+                    ' Each record's two lines are colored alternately in Brown and Coral, in bold
+                    ' Courier.
+                    recordStart(i) = Len(rtb.Text) - i * 2
                     ' Fixed widths: the name is cut to 40 characters and padded to 43. Serial and
                     ' invoice take 18; dates and optional fields take 13.
                     If Len(ZarukyRow.Vec) > 40 Then
@@ -2129,13 +2129,13 @@ Public Class frmMain
                     End If
                     rtb.Text = rtb.Text & vbNewLine
 
-                    ior(i) = Len(rtb.Text) - ion(i) + i * 2
+                    recordLength(i) = Len(rtb.Text) - recordStart(i) + i * 2
                 End If
             Next
 
             altColor = False
             For i = 0 To dvZaruky.Count - 1
-                rtb.Select(ion(i), ior(i))
+                rtb.Select(recordStart(i), recordLength(i))
                 rtb.SelectionFont = New Font("Courier", 10, FontStyle.Bold)
                 If altColor = True Then
                     rtb.SelectionColor = Color.Coral
@@ -2463,22 +2463,22 @@ Public Class frmMain
             If tsbVse.Checked Then
                 s = "Věci všechny"
             End If
-            Dim kkk As Integer = 165
+            Dim listTop As Integer = 165
             .DrawString(s, fontp, Brushes.Black, 50, 150)
 
-            .DrawString(dbRow.Dodavatel, fontp, Brushes.Black, 50, kkk)
+            .DrawString(dbRow.Dodavatel, fontp, Brushes.Black, 50, listTop)
 
             .DrawString(dbRow.SerNum, fontp, Brushes.Black, 380, 150)
-            .DrawString(dbRow.Faktura, fontp, Brushes.Black, 380, kkk)
+            .DrawString(dbRow.Faktura, fontp, Brushes.Black, 380, listTop)
 
             .DrawString(getFirstWord(dbRow.DatKon), fontp, Brushes.Black, 510, 150)
-            .DrawString(getFirstWord(dbRow.DatPoc), fontp, Brushes.Black, 510, kkk)
+            .DrawString(getFirstWord(dbRow.DatPoc), fontp, Brushes.Black, 510, listTop)
 
             .DrawString(dbRow.Optio2, fontp, Brushes.Black, 600, 150)
-            .DrawString(dbRow.Optio3, fontp, Brushes.Black, 600, kkk)
+            .DrawString(dbRow.Optio3, fontp, Brushes.Black, 600, listTop)
 
-            .DrawString(getFirstWord(dbRow.Cena), fontp, Brushes.Black, 700, kkk)
-            .DrawLine(Pens.Black, 50, kkk + 20, 750, kkk + 20)
+            .DrawString(getFirstWord(dbRow.Cena), fontp, Brushes.Black, 700, listTop)
+            .DrawLine(Pens.Black, 50, listTop + 20, 750, listTop + 20)
 
             Dim nestedRow As ListViewItem
             Dim STid As SelectedTag
@@ -2490,18 +2490,18 @@ Public Class frmMain
 
                     i = i + 25
                     Dim lstv As ArrayList = Me.ShortLines(STid.Vec, 40)
-                    .DrawString(lstv(0).ToString, font10b, Brushes.Black, 50, kkk + i)
-                    .DrawString(STid.SerNum, font10b, Brushes.Black, 380, kkk + i)
-                    .DrawString(STid.KonDat, font10b, Brushes.Black, 510, kkk + i)
-                    .DrawString(STid.Optio2, font10b, Brushes.Black, 600, kkk + i)
-                    .DrawString(STid.Cena, font10b, Brushes.Black, 700, kkk + i)
+                    .DrawString(lstv(0).ToString, font10b, Brushes.Black, 50, listTop + i)
+                    .DrawString(STid.SerNum, font10b, Brushes.Black, 380, listTop + i)
+                    .DrawString(STid.KonDat, font10b, Brushes.Black, 510, listTop + i)
+                    .DrawString(STid.Optio2, font10b, Brushes.Black, 600, listTop + i)
+                    .DrawString(STid.Cena, font10b, Brushes.Black, 700, listTop + i)
 
                     i = i + 15
                     lstv = Me.ShortLines(STid.Dodavatel, 40)
-                    .DrawString(lstv(0).ToString, font10b, Brushes.Black, 50, kkk + i)
-                    .DrawString(STid.Faktura, font10b, Brushes.Black, 380, kkk + i)
-                    .DrawString(STid.PocDat, font10b, Brushes.Black, 510, kkk + i)
-                    .DrawString(STid.Optio3, font10b, Brushes.Black, 600, kkk + i)
+                    .DrawString(lstv(0).ToString, font10b, Brushes.Black, 50, listTop + i)
+                    .DrawString(STid.Faktura, font10b, Brushes.Black, 380, listTop + i)
+                    .DrawString(STid.PocDat, font10b, Brushes.Black, 510, listTop + i)
+                    .DrawString(STid.Optio3, font10b, Brushes.Black, 600, listTop + i)
 
                     ' Each item takes 25 + 15 = 40 units. At 920 units the page number is drawn
                     ' and the next item index saved. In a page range the job stops after ToPage.
@@ -2521,9 +2521,9 @@ Public Class frmMain
             Next
 
             ' Only the last page gets the closing line and the total from the status bar.
-            .DrawLine(Pens.Black, 50, kkk + i + 20, 750, kkk + i + 20)
+            .DrawLine(Pens.Black, 50, listTop + i + 20, 750, listTop + i + 20)
             i = i + 25
-            .DrawString(Me.sbpPrice.Text, font10u, Brushes.Black, 690, kkk + i)
+            .DrawString(Me.sbpPrice.Text, font10u, Brushes.Black, 690, listTop + i)
             ' A single-page print has no page number.
             If Pages > 1 Then
                 .DrawString(Pages, fontpage, Brushes.Black, 750, 1100)
