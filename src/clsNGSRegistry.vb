@@ -198,8 +198,7 @@ Module clsNGSRegistry
             If TestKey Is Nothing Then
                 Return ""
             End If
-            Dim breturn As String = CType(TestKey.GetValue(strValName, objDefault), String)
-            QueryRegValue = breturn
+            QueryRegValue = CType(TestKey.GetValue(strValName, objDefault), String)
             TestKey.Close()
             TestKey = Nothing
         Catch

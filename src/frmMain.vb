@@ -2369,8 +2369,7 @@ Public Class frmMain
             AddHandler PrintDocument.PrintPage, AddressOf PrintDocument_PrintPage ' Responds to the print job
         End If
 
-        Dim printDlg As PrintDialog = myPrintDialog
-        With printDlg
+        With myPrintDialog
             .Document = PrintDocument
             .AllowSomePages = True
             .AllowPrintToFile = False
