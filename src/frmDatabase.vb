@@ -55,7 +55,7 @@ Public Class frmDatabase
         btnUprava.Top = CInt(Me.Height / 2) - CInt(btnUprava.Height / 2) - 20
 
         ' najdi polozku v listboxu
-        lbxDatabaze.SelectedIndex = lbxDatabaze.FindString(IIf(JmenoLoad = "všechny", JmenoDef, JmenoLoad))
+        lbxDatabaze.SelectedIndex = lbxDatabaze.FindString(IIf(JmenoLoad = coAll, JmenoDef, JmenoLoad))
     End Sub
 
     Private Sub FreezeForm(ByVal Activate As Boolean)

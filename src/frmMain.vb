@@ -56,7 +56,7 @@ Public Class frmMain
 
     ''' <summary>
     ''' NewBuild is the schema build written into new databases and the target of proUpdateDatabase.
-    ''' Raising it needs a new "If iBuild &lt; n" block there and the same number in checkSDFConn.
+    ''' Raising it needs a new "If iBuild &lt; n" block there.
     ''' </summary>
     Private Const NewBuild As Integer = 3
     Private SortAscending As Boolean = True
@@ -645,9 +645,8 @@ Public Class frmMain
                     AdapterDatabaze.Connection = SdfConn2
                     AdapterZaruky.Connection = SdfConn2
 
-                    ' This 3 must follow NewBuild. A database below it is upgraded in place by
-                    ' proUpdateDatabase.
-                    If .Build < 3 Then
+                    ' A database below NewBuild is upgraded in place by proUpdateDatabase.
+                    If .Build < NewBuild Then
                         proUpdateDatabase(.Build)
                     Else
                         proUpdateSecurity(0, 0)
@@ -1110,7 +1109,7 @@ Public Class frmMain
                     Else
                         ' Sources without database names go into the open database, or into the
                         ' default one in the "všechny" view.
-                        newRow.Item("Databaze") = IIf(JmenoLoad = "všechny", JmenoDef, JmenoLoad)
+                        newRow.Item("Databaze") = IIf(JmenoLoad = coAll, JmenoDef, JmenoLoad)
                     End If
 
                     newRow.Item("Upraveno") = Now
@@ -1155,7 +1154,7 @@ Public Class frmMain
         If FindRow.Table.Columns.Contains("Databaze") Then
             Databaze = FindRow.Item("Databaze").ToString
         Else
-            Databaze = IIf(JmenoLoad = "všechny", JmenoDef, JmenoLoad)
+            Databaze = IIf(JmenoLoad = coAll, JmenoDef, JmenoLoad)
         End If
 
         For Each serRow As DataRow In SearchTable.Rows
@@ -1278,7 +1277,7 @@ Public Class frmMain
         Dim RowA, RowB As ceDatabaze.DatabazeRow
 
         'everything menu
-        tsmi = New ToolStripMenuItem("všechny")
+        tsmi = New ToolStripMenuItem(coAll)
         tsmi.ImageScaling = ToolStripItemImageScaling.None
         If JmenoLoad = tsmi.Text Then
             tsmi.Image = My.Resources.m24checked
@@ -1296,7 +1295,7 @@ Public Class frmMain
             AddHandler tsmi.Click, AddressOf ddbDatabaze_ItemClicked
         Next
         ' The "všechny" view uses the default database's labels and layout.
-        RowB = CeDatabaze1.Databaze.FindByJmeno(IIf(JmenoLoad = "všechny", JmenoDef, JmenoLoad))
+        RowB = CeDatabaze1.Databaze.FindByJmeno(IIf(JmenoLoad = coAll, JmenoDef, JmenoLoad))
 
         With RowB
             MenaDB = .Mena
@@ -1339,7 +1338,7 @@ Public Class frmMain
 
         ' The filter is set on the current DataView. A new view from proLoadDatabazeData needs it
         ' set again, as OpenUdaje does.
-        If JmenoLoad = "všechny" Then
+        If JmenoLoad = coAll Then
             dvZaruky.RowFilter = ""
         Else
             dvZaruky.RowFilter = "Databaze = '" & JmenoLoad & "'"
@@ -1365,7 +1364,7 @@ Public Class frmMain
     Private Sub UpdateDatabazePositions()
         ' Layout is stored only per named database. The "všechny" view, and the state before the
         ' first load, save nothing.
-        If JmenoLast <> "" And JmenoLast <> "všechny" Then
+        If JmenoLast <> "" And JmenoLast <> coAll Then
 
             Dim CeDatabaze_R As ceDatabaze.DatabazeRow = _
                 CeDatabaze1.Databaze.FindByJmeno(JmenoLast)
@@ -1390,7 +1389,7 @@ Public Class frmMain
 #Region "ListViewX"
 
     Public Sub proLoadListView()
-        STid.Database = IIf(JmenoLoad = "všechny", JmenoDef, JmenoLoad)
+        STid.Database = IIf(JmenoLoad = coAll, JmenoDef, JmenoLoad)
         sbpJmeno.Text = ""
         sbpPrice.Text = "0.00"
         lvwZaruky.Items.Clear()
@@ -2300,7 +2299,7 @@ Public Class frmMain
         If lvwZaruky.SelectedItems.Count = 0 Then
             tsbUpravit.Text = "Přidat"
             STid.ID = 0
-            STid.Database = IIf(JmenoLoad = "všechny", JmenoDef, JmenoLoad)
+            STid.Database = IIf(JmenoLoad = coAll, JmenoDef, JmenoLoad)
             sbpJmeno.Text = ""
             Exit Sub
         End If
@@ -2340,7 +2339,7 @@ Public Class frmMain
         ' frmUdaje must set Tag, since it is read unconditionally. "Save" means the data changed.
         If fu.Tag.ToString = "Save" Then
             proLoadDatabazeData()
-            If JmenoLoad = "všechny" Then
+            If JmenoLoad = coAll Then
                 dvZaruky.RowFilter = ""
             Else
                 dvZaruky.RowFilter = "Databaze = '" & JmenoLoad & "'"
@@ -2415,7 +2414,7 @@ Public Class frmMain
         Dim fontpage As New Font("Arial", 12, FontStyle.Bold)
 
         Dim dbRow As ceDatabaze.DatabazeRow = _
-            CeDatabaze1.Databaze.FindByJmeno(IIf(JmenoLoad = "všechny", JmenoDef, JmenoLoad))
+            CeDatabaze1.Databaze.FindByJmeno(IIf(JmenoLoad = coAll, JmenoDef, JmenoLoad))
 
         Dim i As Integer = 0
         ' Pages and Line persist between the pages of one job; Tisk resets them.
@@ -2542,7 +2541,7 @@ Public Class frmMain
         Dim fontpage As New Font("Arial", 12, FontStyle.Bold)
 
         Dim dbRow As ceDatabaze.DatabazeRow = _
-            CeDatabaze1.Databaze.FindByJmeno(IIf(JmenoLoad = "všechny", JmenoDef, JmenoLoad))
+            CeDatabaze1.Databaze.FindByJmeno(IIf(JmenoLoad = coAll, JmenoDef, JmenoLoad))
 
         Dim i As Integer = 0
         Pages = Pages + 1
@@ -2673,7 +2672,7 @@ Public Class frmMain
             Handles timKontrola.Tick
         ' Every tick switches to "U konce" over all databases. The reload is skipped when all
         ' databases are already shown.
-        If JmenoLoad = "všechny" Then
+        If JmenoLoad = coAll Then
             If Not tsbUkonce.Checked Then
                 proUncheckedAll()
                 tsbUkonce.Checked = True
@@ -2686,7 +2685,7 @@ Public Class frmMain
             proUncheckedAll()
             tsbUkonce.Checked = True
         End If
-        JmenoLoad = "všechny"
+        JmenoLoad = coAll
         proLoadDatabaze()
 
 Aktivace:
